@@ -9,8 +9,8 @@ Public Class cntlOddsCalculator
     Dim draw As New clsQuickDraw
     Dim tableSize As Integer
     Public desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-    Public appPath As String = Application.StartupPath & "\"
-    Dim imageFolderPath = appPath & "images\"
+    Public appPath As String = Application.StartupPath & IO.Path.DirectorySeparatorChar
+    Dim imageFolderPath = appPath & "images" & IO.Path.DirectorySeparatorChar
     ''' <summary>
     ''' Index 52 is MYSTERYCARD, the one entry beyond the 52 real cards. cardImagesDead and cardDead
     ''' stop at 51, so a mystery card can never be marked dead.
@@ -120,13 +120,13 @@ Public Class cntlOddsCalculator
         For d = 0 To 21
             frame_card(d) = NOCARD
             frame_cardHandle(d) = draw.newObject(bmpMysteryCard, 1, -1)
-            draw.set_objectPos(frame_cardHandle(d), New Point(frame_x(d), frame_y(d)))
+            draw.objectPos(frame_cardHandle(d)) = New Point(frame_x(d), frame_y(d))
         Next
         For d = 22 To 26
             frame_active(d) = True
             frame_card(d) = MYSTERYCARD
             frame_cardHandle(d) = draw.newObject(bmpMysteryCard, 1, -1)
-            draw.set_objectPos(frame_cardHandle(d), New Point(frame_x(d), frame_y(d)))
+            draw.objectPos(frame_cardHandle(d)) = New Point(frame_x(d), frame_y(d))
         Next
 
         ' Load the frame square from image and create an object for each card to be drag-dropped.
@@ -135,7 +135,7 @@ Public Class cntlOddsCalculator
         square_width = square.Width
         For x = 0 To 21
             frame_handle(x) = draw.newObject(square, 0, -1)
-            draw.set_objectPos(frame_handle(x), New Point(frame_x(x), frame_y(x)))
+            draw.objectPos(frame_handle(x)) = New Point(frame_x(x), frame_y(x))
         Next x
 
         ' change the canvas of the drawing object to the picture table.  This will allow the draw object to draw directly over the canvas.
@@ -150,13 +150,13 @@ Public Class cntlOddsCalculator
 
         ' load the images of the outside of the flop turn and river
         x = draw.newObject(loadImageTo32Bpp(imageFolderPath & "flopTurnRiver.bmp"), 0, -1)
-        draw.set_objectPos(x, New Point(253, 176))
-        draw.set_objectVisible(x, True)
+        draw.objectPos(x) = New Point(253, 176)
+        draw.objectVisible(x) = True
 
         ' load the images of the dragCardText
         x = draw.newObject(loadImageTo32Bpp(imageFolderPath & "dragCards.bmp"), 0, -1)
-        draw.set_objectPos(x, New Point(68, 505))
-        draw.set_objectVisible(x, True)
+        draw.objectPos(x) = New Point(68, 505)
+        draw.objectVisible(x) = True
 
         Dim bitmapCards As Bitmap = loadImageTo32Bpp(imageFolderPath & "cards.bmp")
         ' The sheet is cut as 13 columns by 6 rows, but only the first 4 rows are read.
@@ -199,7 +199,7 @@ Public Class cntlOddsCalculator
         cardImages(MYSTERYCARD) = bmpMysteryCard
         For x = 0 To MYSTERYCARD
             cardHandle(x) = draw.newObject(cardImages(x), 1, -1)
-            draw.set_objectPos(cardHandle(x), New Point(defaultPosX(x), defaultPosY(x)))
+            draw.objectPos(cardHandle(x)) = New Point(defaultPosX(x), defaultPosY(x))
         Next
 
         returnCards()
@@ -245,9 +245,9 @@ Public Class cntlOddsCalculator
             Dim card As Integer = ds_communityCards(x)
             If card >= 0 And card <= 51 Then
                 frame_card(21 + x) = card
-                draw.set_objectImage(frame_cardHandle(21 + x), cardImages(ds_communityCards(x)))
-                draw.set_objectVisible(frame_cardHandle(21 + x), True)
-                draw.set_objectVisible(cardHandle(ds_communityCards(x)), False)
+                draw.objectImage(frame_cardHandle(21 + x)) = cardImages(ds_communityCards(x))
+                draw.objectVisible(frame_cardHandle(21 + x)) = True
+                draw.objectVisible(cardHandle(ds_communityCards(x))) = False
             End If
         Next
         For player = 1 To 10
@@ -260,14 +260,14 @@ Public Class cntlOddsCalculator
                 Dim frame = seatToFrameIdx(player)
                 ' display the card for card 1.
                 frame_card(frame) = card_1
-                draw.set_objectImage(frame_cardHandle(frame), cardImages(card_1))
-                draw.set_objectVisible(frame_cardHandle(frame), True)
-                If card_1 <> 52 Then draw.set_objectVisible(cardHandle(card_1), False)
+                draw.objectImage(frame_cardHandle(frame)) = cardImages(card_1)
+                draw.objectVisible(frame_cardHandle(frame)) = True
+                If card_1 <> 52 Then draw.objectVisible(cardHandle(card_1)) = False
                 ' display the card for card 2.
                 frame_card(frame + 1) = card_2
-                draw.set_objectImage(frame_cardHandle(frame + 1), cardImages(card_2))
-                draw.set_objectVisible(frame_cardHandle(frame + 1), True)
-                If card_2 <> 52 Then draw.set_objectVisible(cardHandle(card_2), False)
+                draw.objectImage(frame_cardHandle(frame + 1)) = cardImages(card_2)
+                draw.objectVisible(frame_cardHandle(frame + 1)) = True
+                If card_2 <> 52 Then draw.objectVisible(cardHandle(card_2)) = False
             End If
         Next
         draw.release()
@@ -346,10 +346,10 @@ Public Class cntlOddsCalculator
                 drag_cardNum = x
                 ' The mystery card stays in the pile while it is dragged, so any number of slots
                 ' can take one.
-                If drag_cardNum <> MYSTERYCARD Then draw.set_objectVisible(handle, False)
-                draw.set_objectImage(drag_handle, cardImages(drag_cardNum))
-                draw.set_objectPos(drag_handle, New Point(draw.get_objectPos(handle).X, draw.get_objectPos(handle).Y))
-                draw.set_objectVisible(drag_handle, True)
+                If drag_cardNum <> MYSTERYCARD Then draw.objectVisible(handle) = False
+                draw.objectImage(drag_handle) = cardImages(drag_cardNum)
+                draw.objectPos(drag_handle) = New Point(draw.objectPos(handle).X, draw.objectPos(handle).Y)
+                draw.objectVisible(drag_handle) = True
                 draw.release()
                 Exit Sub
             End If
@@ -370,9 +370,9 @@ Public Class cntlOddsCalculator
                     drag_cardNum = frame_card(x)
                     ' remove the card from the frame and return it to the pile.
                     removeCardFromFrame(x, False)
-                    draw.set_objectImage(drag_handle, cardImages(drag_cardNum))
-                    draw.set_objectPos(drag_handle, New Point(draw.get_objectPos(handle).X, draw.get_objectPos(handle).Y))
-                    draw.set_objectVisible(drag_handle, True)
+                    draw.objectImage(drag_handle) = cardImages(drag_cardNum)
+                    draw.objectPos(drag_handle) = New Point(draw.objectPos(handle).X, draw.objectPos(handle).Y)
+                    draw.objectVisible(drag_handle) = True
                     draw.release()
                     Exit Sub
                 End If
@@ -385,26 +385,26 @@ Public Class cntlOddsCalculator
         If drag_cardNum = NOCARD Then Exit Sub
         Dim x As Integer = drag_startCardX + (e.X - drag_startCursorX)
         Dim y As Integer = drag_startCardY + (e.Y - drag_startCursorY)
-        draw.set_objectPos(drag_handle, New Point(x, y))
+        draw.objectPos(drag_handle) = New Point(x, y)
     End Sub
 
     Private Sub picTable_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picTable.MouseUp
         Dim frame As Integer
 
         If drag_cardNum = NOCARD Then Exit Sub
-        frame = checkClosestFrame(draw.get_objectPos(drag_handle).X, draw.get_objectPos(drag_handle).Y)
+        frame = checkClosestFrame(draw.objectPos(drag_handle).X, draw.objectPos(drag_handle).Y)
 
         If frame < 0 Then
             ' there is no frame to add the card. if the card is not coming from the 'frame' then return the card to the pile.
             draw.freeze()
-            draw.set_objectVisible(drag_handle, False)
-            draw.set_objectVisible(cardHandle(drag_cardNum), True)
+            draw.objectVisible(drag_handle) = False
+            draw.objectVisible(cardHandle(drag_cardNum)) = True
             drag_cardNum = NOCARD
             draw.release()
             Exit Sub
         End If
         draw.freeze()
-        draw.set_objectVisible(drag_handle, False)
+        draw.objectVisible(drag_handle) = False
         ' Dropping on an occupied slot sends the previous card back to the pile.
         placeCardInFrame(frame, drag_cardNum, True)
         draw.release()
@@ -426,11 +426,11 @@ Public Class cntlOddsCalculator
                     ' The mouse click is NOT within the frame zone
                 Else
                     ' The mouse click is within the frame zone
-                    draw.set_objectVisible(drag_handle, False)
+                    draw.objectVisible(drag_handle) = False
                     If drag_cardNum >= 0 Then
                         ' The dragged card is returned to the pile - hence if it came from the frame, it is returned to the pile.
                         ' If drag card came from the frame that was double clicked, no action will actually occur - the drag_cardNum = NOCARD
-                        draw.set_objectVisible(cardHandle(drag_cardNum), True)
+                        draw.objectVisible(cardHandle(drag_cardNum)) = True
                         drag_cardNum = NOCARD
                     End If
                     removeCardFromFrame(x, True)
@@ -453,9 +453,9 @@ Public Class cntlOddsCalculator
     Private Sub cardDeadInvert(ByVal card As Integer)
         cardDead(card) = Not cardDead(card)
         If cardDead(card) Then
-            draw.set_objectImage(cardHandle(card), cardImagesDead(card))
+            draw.objectImage(cardHandle(card)) = cardImagesDead(card)
         Else
-            draw.set_objectImage(cardHandle(card), cardImages(card))
+            draw.objectImage(cardHandle(card)) = cardImages(card)
         End If
     End Sub
 
@@ -472,20 +472,20 @@ Public Class cntlOddsCalculator
 
         ' put all cards back.
         For card = 0 To MYSTERYCARD
-            draw.set_objectVisible(cardHandle(card), True)
+            draw.objectVisible(cardHandle(card)) = True
 
         Next
 
         ' first empty + 5 good cards
         For card = 0 To 21
             frame_card(card) = NOCARD
-            draw.set_objectVisible(frame_cardHandle(card), False)
+            draw.objectVisible(frame_cardHandle(card)) = False
         Next
         ' last 5 rows
         For card = 22 To 26
             frame_card(card) = MYSTERYCARD
-            draw.set_objectImage(frame_cardHandle(card), bmpMysteryCard)
-            draw.set_objectVisible(frame_cardHandle(card), True)
+            draw.objectImage(frame_cardHandle(card)) = bmpMysteryCard
+            draw.objectVisible(frame_cardHandle(card)) = True
         Next
 
         draw.release()
@@ -502,11 +502,11 @@ Public Class cntlOddsCalculator
 
             draw.freeze()
             ' Return the card to the pile.
-            If returnCards Then draw.set_objectVisible(cardHandle(frame_card(frame)), True)
+            If returnCards Then draw.objectVisible(cardHandle(frame_card(frame))) = True
 
             ' Make the Frame frame empty
             frame_card(frame) = NOCARD
-            draw.set_objectVisible(frame_cardHandle(frame), False)
+            draw.objectVisible(frame_cardHandle(frame)) = False
 
             ' if card is a mystery card, the other card no longer has to be a mystery card
             If card = MYSTERYCARD Then
@@ -515,7 +515,7 @@ Public Class cntlOddsCalculator
                 If frame = f Then f = f + 1
                 If frame_card(f) = MYSTERYCARD Then
                     frame_card(f) = NOCARD
-                    draw.set_objectVisible(frame_cardHandle(f), False)
+                    draw.objectVisible(frame_cardHandle(f)) = False
                 End If
             End If
 
@@ -528,12 +528,12 @@ Public Class cntlOddsCalculator
 
             draw.freeze()
             ' Return the card to the pile.
-            If returnCards Then draw.set_objectVisible(cardHandle(frame_card(frame)), True)
+            If returnCards Then draw.objectVisible(cardHandle(frame_card(frame))) = True
 
             ' remove the inputcard from the frame and replace it with a mystery card
             frame_card(frame) = MYSTERYCARD
-            draw.set_objectImage(frame_cardHandle(frame), cardImages(MYSTERYCARD))
-            draw.set_objectVisible(frame_cardHandle(frame), True)
+            draw.objectImage(frame_cardHandle(frame)) = cardImages(MYSTERYCARD)
+            draw.objectVisible(frame_cardHandle(frame)) = True
 
             draw.release()
 
@@ -587,14 +587,14 @@ Public Class cntlOddsCalculator
         ' When the replaced card is MYSTERYCARD, this only re-shows the pile's mystery card, which
         ' is already visible.
         If returnCards And Not frame_card(frame) = -1 And Not frame_card(frame) = card Then
-            draw.set_objectVisible(cardHandle(frame_card(frame)), True)
+            draw.objectVisible(cardHandle(frame_card(frame))) = True
         End If
         frame_card(frame) = card
         If card >= 0 Then
-            draw.set_objectImage(frame_cardHandle(frame), cardImages(card))
-            draw.set_objectVisible(frame_cardHandle(frame), True)
+            draw.objectImage(frame_cardHandle(frame)) = cardImages(card)
+            draw.objectVisible(frame_cardHandle(frame)) = True
         Else
-            draw.set_objectVisible(frame_cardHandle(frame), False)
+            draw.objectVisible(frame_cardHandle(frame)) = False
         End If
     End Sub
 
@@ -871,7 +871,7 @@ Public Class cntlOddsCalculator
         End If
         ' refresh board frames
         For x = 0 To 21
-            draw.set_objectVisible(frame_handle(x), frame_active(x))
+            draw.objectVisible(frame_handle(x)) = frame_active(x)
         Next
 
         draw.release()

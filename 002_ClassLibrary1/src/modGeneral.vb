@@ -2,12 +2,12 @@ Option Explicit On
 Module modGeneral
     Public desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
     ''' <summary>
-    ''' StartupPath has no trailing backslash; one is added here so the folders below can append
+    ''' StartupPath has no trailing separator; one is added here so the folders below can append
     ''' directly.
     ''' </summary>
-    Public appPath As String = System.Windows.Forms.Application.StartupPath & "\"
-    Public imageFolderPath As String = appPath & "images\"
-    Public soundFolderPath As String = appPath & "sounds\"
+    Public appPath As String = System.Windows.Forms.Application.StartupPath & IO.Path.DirectorySeparatorChar
+    Public imageFolderPath As String = appPath & "images" & IO.Path.DirectorySeparatorChar
+    Public soundFolderPath As String = appPath & "sounds" & IO.Path.DirectorySeparatorChar
     ''' <summary>
     ''' Negative, so these never fall in the card range bestHand reads.
     ''' </summary>

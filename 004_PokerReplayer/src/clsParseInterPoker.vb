@@ -142,7 +142,7 @@ Public Class clsParseInterPoker
         End If
 
         If s1 = "seat" Then
-            sp.optionalCharacters(":=,;")
+            sp.optionalCharacters(":=,;#")
             seat = CInt(Val(sp.readWord))
             ' Seats are limited to 1..10 because the f_seat arrays are indexed by seat number.
             If seat < 1 Or seat > 10 Then Return False

@@ -8,7 +8,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents menu_url16 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents playTimer As System.Windows.Forms.Timer
+    Private WithEvents playTimer As New System.Windows.Forms.Timer
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         butDebug.Visible = False

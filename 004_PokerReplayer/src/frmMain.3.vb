@@ -6,8 +6,8 @@ Partial Public Class frmMain
     ''' file. 0, the starting value, is treated like 3.
     ''' </summary>
     Dim playStatus As Integer
-    Dim gameID As clsGameIDHandler
-    Dim ep As clsParseGame
+    Dim gameID As New clsGameIDHandler
+    Dim ep As New clsParseGame
     ''' <summary>
     ''' Index of the last action performed, 0 before the first.
     ''' </summary>

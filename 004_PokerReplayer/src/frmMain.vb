@@ -72,4 +72,18 @@ Partial Public Class frmMain
     Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
 
+    ''' <summary>
+    ''' The log and comments splitter's distance, and the form's height with the log, comments and
+    ''' history area shown below the table and with it hidden: the table's tab page ends at 543 in
+    ''' the client area, the tab control's border adds 4, the whole client area is 656 high, and the
+    ''' window frame adds 34.
+    ''' </summary>
+    Const HISTORY_WINDOW_DEFAULT_SIZE As Integer = 233
+    Const formFullHeight As Integer = 656 + 34
+    Const formMinimizedHeight As Integer = 543 + 4 + 34
+
+    Dim protectedFile As Boolean                ' a protected .prp is loaded: no history text, no save
+    Dim messageWindowIsVisible As Boolean
+    Dim cmbSelectHand_IsSetByPrgm As Boolean    ' setCmbSelectHandIndex is changing the selection
+
 End Class

@@ -24,10 +24,13 @@ Module modGeneral
 
     Public desktopPath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop)
     ''' <summary>
-    ''' appPath ends with a backslash, so folder names are added to it directly.
+    ''' appPath ends with the path separator, so folder names are added to it directly.
     ''' </summary>
-    Public appPath As String = System.Windows.Forms.Application.StartupPath & "\"
+    Public appPath As String = System.Windows.Forms.Application.StartupPath & IO.Path.DirectorySeparatorChar
     Public isRegistered As Boolean = False
+    ' SHA-256 fingerprint of the activation code that the registration site issues; the program
+    ' holds no code and nothing from which one can be made.
+    Private Const ACTIVATION_CODE_SHA256 As String = "8B26D72CC4999751737A8B9ED33E561150930AA6335A4D6D09B14B91B7F05BE0"
 
     Private n1 As Integer = My.Application.Info.Version.Major
     Private n2 As Integer = My.Application.Info.Version.Minor
@@ -35,7 +38,7 @@ Module modGeneral
     Public versionShort As String = n1 & "." & n2
     Public versionLong As String = versionShort & "." & n3
 
-    Public imageFolderPath As String = appPath & "images\"
+    Public imageFolderPath As String = appPath & "images" & IO.Path.DirectorySeparatorChar
     Public formTitle As String = "Poker Replayer " & versionShort
 
     ''' <summary>
@@ -63,6 +66,17 @@ Module modGeneral
         If n = 0 Then Return newfile
         Return Left(newfile, n - 1)
     End Function
+
+    ' The licence check: True only for the code issued by the registration site.
+    Public Function confirmKey(ByVal regkey As String) As Boolean
+        Dim code As Byte() = System.Text.Encoding.UTF8.GetBytes(Trim(UCase(regkey)))
+        Dim fingerprint As Byte() = System.Security.Cryptography.SHA256.Create().ComputeHash(code)
+        Return Replace(BitConverter.ToString(fingerprint), "-", "") = ACTIVATION_CODE_SHA256
+    End Function
+
+    Public Sub checkIfRegistered()
+        isRegistered = confirmKey(My.Settings.registrationKey)
+    End Sub
 
     Public Sub openHomePage(ByVal url As String)
         Process.Start("IExplore.exe", url)
