@@ -414,7 +414,9 @@ textFile:
     Public Sub scrollToLine(ByVal linenum As Integer)
         If selectLine(linenum) = True Then
             rtb.ScrollToCaret()
-            rtb.Select()
+            ' Focused once the caller's event is over: focusing it inside the Hand History tab's
+            ' Enter event raises that Enter event again under Mono, without end.
+            rtb.BeginInvoke(New MethodInvoker(AddressOf rtb.Select))
         End If
     End Sub
 
