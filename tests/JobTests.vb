@@ -69,4 +69,115 @@ Public Class JobTests
                  Assert.True(main.tabHandHistory.Enabled)
              End Sub)
     End Sub
+
+    <Fact>
+    Public Sub replayButtonsAndSpeed()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 main.loadFile(dataFile("party.txt"))
+                 click(main.btStepForward) : click(main.btStepForward)
+                 Assert.Equal("Carol posts big blind ($2)", logLines().Last)
+                 click(main.btStepBack)
+                 Assert.Equal("<--", logLines().Last)
+                 click(main.btRestart)
+                 click(main.btStepForward)
+                 Assert.Equal({"GAME # 1001", "============================================", "Bob posts small blind ($1)"}, logLines().Skip(logLines().Count - 3))
+
+                 ' The fastest speed, then Play until the hand ends; Stop Between Hands pauses there.
+                 Dim onMouseDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                 onMouseDown.Invoke(main.sliderSpeed.picSlider, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 110, 5, 0)})
+                 Assert.Equal(4, PokerReplayer.My.Settings.speed)
+                 PokerReplayer.My.Settings.stopBetweenHands = True
+                 click(main.btPlay)
+                 Dim until As Date = Now.AddSeconds(20)
+                 Do Until logLines().Last.Contains("END OF GAME") Or Now > until
+                     Application.DoEvents()
+                     Threading.Thread.Sleep(10)
+                 Loop
+                 Assert.Contains("Alice wins $73", logLines())
+                 Assert.Contains("Bob said: ""nice hand""", logLines())
+                 Assert.Equal("1001", main.cmbSelectHand.SelectedItem)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub chooseAHandWithTheButtonsAndTheList()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 answer(Sub() main.loadFile(dataFile("b2b.txt")))
+                 Assert.Contains("MessageBoxForm: Two hands from the B2B network", dialogsSeen)
+                 click(main.btNext)
+                 Assert.Equal("7002", f_gameID)
+                 Assert.Equal("7002", main.cmbSelectHand.SelectedItem)
+                 click(main.btLast)
+                 Assert.Equal("7001", f_gameID)
+                 main.cmbSelectHand.SelectedIndex = 1
+                 Assert.Equal("7002", f_gameID)
+                 Assert.Equal(6000, f_seatMoney(3))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub openFromTheClipboardByDroppingAndFromTheRecentFiles()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 Clipboard.SetText(IO.File.ReadAllText(dataFile("interpoker.txt")) & "Copied from the site")
+                 main.menu_newFromClip.PerformClick()
+                 Assert.Equal({"5001", "5002"}, main.cmbSelectHand.Items.Cast(Of String))
+                 Assert.True(main.hh.flagChangedButNotSaved)
+
+                 Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {dataFile("party.txt")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+                 GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.pokerTable.picTable, New Object() {drop})
+                 Assert.Equal({"1001", "1002"}, main.cmbSelectHand.Items.Cast(Of String))
+                 Assert.Equal("1 party.txt", main.menu_file1.Text)
+
+                 answer(Sub() main.loadFile(dataFile("b2b.txt")))
+                 Assert.Equal("2 party.txt", main.menu_file2.Text)
+                 main.menu_file2.PerformClick()
+                 Assert.Equal("1001", f_gameID)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub editTheHandHistoryAndReadItAgain()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 main.loadFile(dataFile("party.txt"))
+                 For i As Integer = 1 To 6
+                     click(main.btStepForward)
+                 Next
+                 main.TabControl1.SelectedTab = main.tabHandHistory
+                 Application.DoEvents()
+                 ' The editor shows the line of the current action: "Carol calls [$4]."
+                 Assert.Equal(15, main.hh.rtb.GetLineFromCharIndex(main.hh.rtb.SelectionStart))
+                 main.hh.rtb.Select(main.hh.rtb.GetFirstCharIndexFromLine(13), 0)
+                 main.hh.butComment.PerformClick()
+                 main.hh.rtb.SelectedText = "Raise first in"
+                 Assert.Equal(">>>Raise first in ", main.hh.rtb.Lines(13))
+                 ' Cut and paste back "Bob folds.", delete "Bob: " of the chat line.
+                 main.hh.rtb.Select(main.hh.rtb.GetFirstCharIndexFromLine(15), 10)
+                 main.hh.butCut.PerformClick()
+                 Assert.Equal("", main.hh.rtb.Lines(15))
+                 main.hh.butPaste.PerformClick()
+                 Assert.Equal("Bob folds.", main.hh.rtb.Lines(15))
+                 main.hh.rtb.Select(main.hh.rtb.GetFirstCharIndexFromLine(21), 5)
+                 main.hh.butDelete.PerformClick()
+                 Assert.Equal("nice hand", main.hh.rtb.Lines(21))
+                 ' Find and replace: every "Carol" becomes "Dave".
+                 main.hh.butFind.PerformClick()
+                 Dim find As ClassLibrary2.frmFindReplace = Application.OpenForms.OfType(Of ClassLibrary2.frmFindReplace).Single()
+                 find.txtFind.Text = "Carol"
+                 find.txtReplaceWith.Text = "Dave"
+                 find.butReplaceAll.PerformClick()
+                 find.butCancel.PerformClick()
+                 Assert.DoesNotContain("Carol", main.hh.rtb.Text)
+
+                 main.TabControl1.SelectedTab = main.tabPokerTable
+                 Application.DoEvents()
+                 Assert.True(main.hh.flagChangedButNotSaved)
+                 Assert.Equal(1, f_actions.Cast(Of Object).Count(Function(a) a.action = gameActions.cmd_textComment AndAlso a.txt = "Raise first in"))
+                 Assert.Equal(0, f_actions.Cast(Of Object).Count(Function(a) a.action = gameActions.chats))
+                 Assert.Equal("Dave", f_seatNames(3))
+             End Sub)
+    End Sub
 End Class

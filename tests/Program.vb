@@ -9,13 +9,15 @@ Imports Xunit
 ''' answers to the dialogs that the program shows.
 ''' </summary>
 Public Module Program
-    Public ReadOnly testFolder As String = AppDomain.CurrentDomain.BaseDirectory
+    Public ReadOnly testFolder As String = IO.Path.GetDirectoryName(GetType(Program).Assembly.Location) & IO.Path.DirectorySeparatorChar
     Public ReadOnly dataFolder As String = IO.Path.Combine(testFolder, "data")
     ''' <summary>
     ''' Each dialog answered, as its type and its message or caption.
     ''' </summary>
     Public dialogsSeen As New List(Of String)
 
+    Public ReadOnly historyFolders() As String = {"/PartyGaming/PartyPoker/HandHistory", "/PartyPoker/HandHistory", "/PokerStars/HandHistory"}
+    Public fileMenuAtStart As String
     Private uiControl As Control
     Private main As PokerReplayer.frmMain
 
@@ -61,10 +63,21 @@ Public Module Program
             ClassLibrary1.modGeneral.imageFolderPath = PokerReplayer.modGeneral.imageFolderPath
             ClassLibrary1.modGeneral.soundFolderPath = IO.Path.Combine(testFolder, "sounds") & IO.Path.DirectorySeparatorChar
             IO.File.WriteAllText(IO.Path.Combine(testFolder, "1.dat"), "")
+            ' A machine where the program has not run: no file association yet, and two sites'
+            ' hand-history folders under the program-files folder, which is "" under Mono.
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.prp", False)
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\prp File", False)
+            For Each folder As String In historyFolders
+                IO.Directory.CreateDirectory(folder)
+            Next
             main = PokerReplayer.My.MyProject.Forms.frmMain
             main.oddsCalculator.GetType().GetField("imageFolderPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main.oddsCalculator, PokerReplayer.modGeneral.imageFolderPath)
             answer(Sub() main.Show(), AddressOf registerLater)
+            fileMenuAtStart = main.menu_file1.Text
         End If
+        ' Each test begins on the Table tab.
+        main.TabControl1.SelectedTab = main.tabPokerTable
+        Application.DoEvents()
         Return main
     End Function
 

@@ -105,9 +105,8 @@ Public Class handHistoryEditor
         Dim retval As Boolean
 
         OpenFileDialog1.ReadOnlyChecked = False
-        ' The desktop is used only while the dialog has no initial directory; it replaces any
-        ' startFolder passed in.
-        If OpenFileDialog1.InitialDirectory = "" Then
+        ' With no startFolder given, the desktop is used while the dialog has no initial directory.
+        If startFolder = "" And OpenFileDialog1.InitialDirectory = "" Then
             startFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         End If
 
@@ -370,6 +369,8 @@ textFile:
         If pos2 < 0 Then
             findReplace.displayNotFound()
         Else
+            ' Mono's Find leaves the selection where it was, so the match is selected here.
+            rtb.Select(pos2, Len(findText))
             findReplace.displayFound()
             rtb.Focus()
         End If
@@ -384,9 +385,9 @@ textFile:
         If LCase(rtb.SelectedText) <> LCase(findText) Then Exit Sub
         rtb.SelectedText = replaceText
         pos1 = rtb.SelectionStart + Len(replaceText)
-        ' Find selects the next match, ready for another Replace; the returned position is not
-        ' used.
+        ' The next match is selected, ready for another Replace.
         pos1 = rtb.Find(findText, pos1, RichTextBoxFinds.None)
+        If pos1 >= 0 Then rtb.Select(pos1, Len(findText))
         rtb.Focus()
     End Sub
 
@@ -401,6 +402,7 @@ textFile:
         While pos1 >= 0
             pos1 = rtb.Find(findText, pos2, RichTextBoxFinds.None)
             If pos1 < 0 Then Exit While
+            rtb.Select(pos1, Len(findText))
             rtb.SelectedText = replaceText
             ' The search resumes after the inserted text, so a replacement that contains findText,
             ' like "a" to "aa", is not matched again.
