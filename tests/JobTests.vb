@@ -180,4 +180,154 @@ Public Class JobTests
                  Assert.Equal("Dave", f_seatNames(3))
              End Sub)
     End Sub
+
+    <Fact>
+    Public Sub protectedPrpAsksItsPassword()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 Dim body As String = ""
+                 Assert.True(New cryptation().Encrypt("<hidehh>secret<endofpassword>" & IO.File.ReadAllText(dataFile("party.txt")), body))
+                 Dim prp As String = IO.Path.Combine(testFolder, "protected.prp")
+                 IO.File.WriteAllText(prp, "generator pokerreplayer 1.1.0 protected" & vbCrLf & "type=texasholdem" & vbCrLf & "------------------------------------------" & vbCrLf & body)
+                 main.loadFile(dataFile("interpoker.txt"))
+
+                 Dim asked As Integer = dialogsSeen.Count
+                 answer(Sub() main.loadFile(prp), passwordAnswer("guess"))
+                 Assert.Equal(Enumerable.Repeat("frmPRPPassword: Enter Password", 5), dialogsSeen.Skip(asked))
+                 Assert.Equal("5001", f_gameID)
+                 Assert.True(main.tabHandHistory.Enabled)
+
+                 answer(Sub() main.loadFile(prp), passwordAnswer("secret"))
+                 Assert.Equal({"1001", "1002"}, main.cmbSelectHand.Items.Cast(Of String))
+                 Assert.False(main.tabHandHistory.Enabled)
+                 Assert.False(main.menu_save.Enabled)
+                 Assert.False(main.menu_showHHWindow.Enabled)
+                 main.TabControl1.SelectedTab = main.tabHandHistory
+                 Application.DoEvents()
+                 Assert.Same(main.tabPokerTable, main.TabControl1.SelectedTab)
+                 main.loadFile(dataFile("interpoker.txt"))
+                 Assert.True(main.tabHandHistory.Enabled And main.menu_save.Enabled)
+             End Sub)
+    End Sub
+
+    Private Shared Function passwordAnswer(ByVal password As String) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   If Not TypeOf f Is ClassLibrary2.frmPRPPassword Then Return False
+                   CType(f, ClassLibrary2.frmPRPPassword).txtPassword.Text = password
+                   CType(f, ClassLibrary2.frmPRPPassword).butOK.PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub optionsTakeEffectAndAreKept()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 Dim settings As PokerReplayer.My.MySettings = PokerReplayer.My.Settings
+                 Dim showOpp As Boolean = settings.showOppCards
+                 main.menu_showOpp.PerformClick()
+                 Assert.Equal(Not showOpp, settings.showOppCards)
+                 Assert.Equal(Not showOpp, main.pokerTable.showOppCards)
+                 main.menu_showOpp.PerformClick()
+                 Dim fourColor As Boolean = settings.fourColorDeck
+                 main.menu_4color.PerformClick()
+                 Assert.Equal(Not fourColor, main.pokerTable.fourColorDeck)
+                 Assert.Equal(Not fourColor, settings.fourColorDeck)
+                 main.menu_4color.PerformClick()
+                 For Each item As ToolStripMenuItem In {main.menu_sound, main.menu_stopBetween, main.menu_heroToFront}
+                     Dim before As Boolean = item.Checked
+                     item.PerformClick()
+                     Assert.Equal(Not before, CBool(settings(item.Name.Replace("menu_sound", "soundOn").Replace("menu_stopBetween", "stopBetweenHands").Replace("menu_heroToFront", "heroToFront"))))
+                     item.PerformClick()
+                 Next
+
+                 ' Hiding the history window with the log hidden shortens the form to the table.
+                 main.messageWindowVisible(False)
+                 If Not main.menu_showHHWindow.Checked Then main.menu_showHHWindow.PerformClick()
+                 Dim fullHeight As Integer = main.Height
+                 main.menu_showHHWindow.PerformClick()
+                 Assert.False(settings.showHH)
+                 Dim tableHeight As Integer = main.Height
+                 Assert.True(tableHeight < fullHeight)
+                 main.menu_showHHWindow.PerformClick()
+                 Assert.True(settings.showHH)
+                 Assert.True(main.Height > tableHeight)
+                 Assert.False(main.SplitContainer1.Panel1Collapsed)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub webMenuAboutAndRegistration()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 Assert.Equal({"Example Poker News", "http://www.example.com/news"}, {main.menu_url2.Text, CStr(main.menu_url2.Tag)})
+                 Assert.Equal({"Example Poker Forum", "http://www.example.org/forum"}, {main.menu_url3.Text, CStr(main.menu_url3.Tag)})
+                 answer(Sub() main.menu_about.PerformClick())
+                 Assert.Contains("AboutBox: About " & modGeneral.formTitle, dialogsSeen)
+
+                 Dim invalidShown As New List(Of Boolean)
+                 answer(Sub() main.RegisterToolStripMenuItem.PerformClick(),
+                        Function(f As Form)
+                            Dim registration As frmRegistration = TryCast(f, frmRegistration)
+                            If registration Is Nothing Then Return False
+                            For Each code As String In {"ABCD-1234-EFGH", ""}
+                                registration.txtRegKey.Text = code
+                                registration.butRegister.PerformClick()
+                                invalidShown.Add(registration.lblError.Visible)
+                            Next
+                            registration.butCancel.PerformClick()
+                            Return True
+                        End Function)
+                 Assert.Equal({True, True}, invalidShown)
+                 Assert.False(modGeneral.isRegistered)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub openHistoryFolderListsTheFoldersAndOpensInTheChosenOne()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 Dim items As ToolStripItemCollection = main.OpenFromCasinoFolderToolStripMenuItem.DropDownItems
+                 Assert.True(main.OpenFromCasinoFolderToolStripMenuItem.Enabled)
+                 Assert.Equal({"PartyPoker(1)", "PartyPoker(2)", "PokerStars"}, items.Cast(Of ToolStripItem).Take(3).Select(Function(i) i.Text))
+                 Assert.Equal("\PokerStars\HandHistory", CStr(items(2).Tag))
+                 Dim shownIn As String = ""
+                 IO.File.Copy(dataFile("interpoker.txt"), "/PokerStars/HandHistory/today.txt", True)
+                 answer(Sub() main.ToolStripMenuItem4.PerformClick(),
+                        Function(f As Form)
+                            shownIn = main.hh.OpenFileDialog1.InitialDirectory
+                            Return fileDialogAnswer(main.hh.OpenFileDialog1, "today.txt")(f)
+                        End Function)
+                 Assert.Equal("\PokerStars\HandHistory", shownIn)
+                 Assert.Equal({"5001", "5002"}, main.cmbSelectHand.Items.Cast(Of String))
+                 Assert.EndsWith(" - today", main.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub firstRunSetsTheAssociationAndTheSample()
+        onUi(Sub()
+                 mainWindow()
+                 Assert.Equal("1 sample.prp", fileMenuAtStart)
+                 Assert.False(IO.File.Exists(IO.Path.Combine(testFolder, "1.dat")))
+                 Dim classes As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Classes")
+                 Assert.Equal("prp File", classes.OpenSubKey(".prp").GetValue(""))
+                 Assert.Equal("Poker Replayer", classes.OpenSubKey(".prp").GetValue("Content Type"))
+                 Assert.Equal("Poker Replayer Hand History", classes.OpenSubKey("prp File").GetValue(""))
+                 Assert.Equal(testFolder & "pokerreplayer.exe %1", classes.OpenSubKey("prp File\shell\open\command").GetValue(""))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub exitAsksToSaveUnsavedChanges()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 main.loadFile(dataFile("party.txt"))
+                 main.hh.rtb.AppendText(vbLf & ">>> changed")
+                 answer(Sub() main.menu_exit.PerformClick(), messageBoxAnswer(DialogResult.Cancel))
+                 Assert.Equal("MessageBoxForm: Do you want to save changes to the document?", dialogsSeen.Last)
+                 Assert.True(main.Visible)
+                 Assert.True(main.hh.flagChangedButNotSaved)
+             End Sub)
+    End Sub
 End Class

@@ -17,7 +17,7 @@ Public Class frmPRPPassword
     Private Sub butOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOK.Click
         If Trim(txtPassword.Text) = correctPassword Then
             result = True
-            Me.Hide()
+            Me.Close()
         Else
             ' Clearing fires TextChanged, which hides lblErr, so the warning must be shown after
             ' this line.
@@ -28,7 +28,7 @@ Public Class frmPRPPassword
             ' The fifth wrong entry closes the dialog with result False.
             If failCount > 4 Then
                 result = False
-                Me.Hide()
+                Me.Close()
             End If
         End If
     End Sub
@@ -39,6 +39,6 @@ Public Class frmPRPPassword
 
     Private Sub butCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCancel.Click
         result = False
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

@@ -337,9 +337,10 @@ Partial Public Class frmMain
     End Sub
     Private Sub tabHandHistory_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabHandHistory.Enter
         ' A protected file may not show its history text, so entering this tab switches straight
-        ' back to the table tab.
+        ' back to the table tab, once the tab change under way is over (under Mono, a change made
+        ' inside it leaves this tab's page shown).
         If protectedFile Then
-            TabControl1.SelectedIndex = 0
+            BeginInvoke(New MethodInvoker(Sub() TabControl1.SelectedIndex = 0))
             Exit Sub
         End If
         activeTab = 1
