@@ -104,4 +104,84 @@ Public Class ParserTests
         Assert.Equal("Alice", f_heroName)
         Assert.Equal(New Integer() {35, 9}, New Integer() {f_seatCard1(1), f_seatCard2(1)})
     End Sub
+
+    <Fact>
+    Public Sub lineReaderRules()
+        Dim sp As New clsStringParser
+        sp.line = "Bob is All-In and doesn't ** fold #12"
+        Assert.Equal({"bob", "is", "all", "-", "in", "and", "doesn", "'", "t", "**", "fold", "#"}, Enumerable.Range(1, 12).Select(Function(i) sp.readWord()))
+        Assert.Equal(12, sp.readLong())
+        Assert.Equal("", sp.readWord())
+        sp.line = "Alice: said"
+        Assert.Equal(-1, sp.readLong())
+        sp.back()
+        Assert.Equal("Alice", sp.readUntilChar(" :"))
+        Assert.Equal(":", sp.readNextChar())
+        Assert.False(sp.jumpToAfterString("bob"))
+        Assert.True(sp.findString("SAID"))
+        Assert.True(sp.jumpToAfterString("SA"))
+        Assert.Equal("id", sp.readUntilEndOfLine())
+        Assert.Equal("", sp.readNextChar())
+
+        ' Amounts in cents, after a currency sign; digits inside a name are no amount.
+        sp.line = "Player10 raises $1,234.50 to $2/$4 or 0.5"
+        Assert.Equal({123450, 200, 400, 50, 0}, Enumerable.Range(1, 5).Select(Function(i) sp.readMoney()))
+        sp.line = "( 100 EUR in seat 3 )"
+        Assert.Equal(10000, sp.readMoneyB2B())
+        Assert.Equal("in", sp.readWord())
+
+        ' Cards stand alone; "Ace" holds none.
+        sp.line = "shows [ 10c, Ah ] Ace high"
+        Assert.Equal({47, 12, -1}, Enumerable.Range(1, 3).Select(Function(i) sp.readNextCard()))
+        sp.optionalCharacters("] ")
+        Assert.Equal("ace", sp.readWord())
+    End Sub
+
+    <Fact>
+    Public Sub handListKnowsEachSiteAndTellsDuplicatesApart()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 main.hh.rtb.Text = String.Join(vbLf, {"***** Hand History for Game 111 *****", "Game #222: Hold'em NL",
+                     "Game # 333 - Texas Hold'em No Limit EUR", "Hand #444 Bordet: Stockholm", "PokerStars Game #555: Hold'em No Limit",
+                     "** Game ID 666 **", "Full Tilt Poker Game #777: Table X", "FullTiltPoker Game #888: Table Y", "Game #222: Hold'em NL"})
+                 Dim hands As New clsGameIDHandler
+                 hands.findGames()
+                 Dim found As New List(Of String)
+                 For i As Integer = 1 To hands.getNumOfGames
+                     found.Add(hands.currentGameID & " site " & hands.currentCasino & " lines " & hands.getLineNumStart & "-" & hands.getLineNumEnd)
+                     hands.nextGame()
+                 Next
+                 Assert.Equal({"111 site 1 lines 0-0", "222 site 2 lines 1-1", "333 site 3 lines 2-3", "555 site 5 lines 4-4", "666 site 6 lines 5-5",
+                               "777 site 7 lines 6-6", "888 site 7 lines 7-7", "222(2) site 2 lines 8-2", "444 site 4 lines 3-8"}, found)
+                 Assert.True(hands.isLastGame)
+
+                 ' The PokerStars hand is listed, and stops at the replay's unknown-game check.
+                 main.loadFile(IO.Path.Combine(dataFolder, "party.txt"))
+                 main.TabControl1.SelectedTab = main.tabHandHistory
+                 Application.DoEvents()
+                 main.hh.rtb.Text = "PokerStars Game #555: Hold'em No Limit ($1/$2)" & vbLf & "Seat 1: Alice ($200 in chips)"
+                 main.TabControl1.SelectedTab = main.tabPokerTable
+                 Application.DoEvents()
+                 Assert.Equal({"555"}, main.cmbSelectHand.Items.Cast(Of String))
+                 Assert.Equal(gameTypes.unknown, f_gameType)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub trialPlaysTenHandsAFile()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 Dim hand() As String = IO.File.ReadAllLines(IO.Path.Combine(dataFolder, "party.txt")).Skip(1).TakeWhile(Function(l) l <> "").Concat({""}).ToArray()
+                 Dim file As String = IO.Path.Combine(testFolder, "twelve hands.txt")
+                 IO.File.WriteAllLines(file, Enumerable.Range(1, 12).SelectMany(Function(i) hand.Select(Function(l) l.Replace("Game 1001", "Game " & (2000 + i)))))
+                 Dim reminders As Integer = dialogsSeen.Where(Function(d) d.StartsWith("frmRegistration")).Count()
+                 answer(Sub() main.loadFile(file), AddressOf registerLater)
+                 Assert.Equal(Enumerable.Range(2001, 10).Select(Function(i) CStr(i)), main.cmbSelectHand.Items.Cast(Of String))
+                 Assert.Equal(reminders + 1, dialogsSeen.Where(Function(d) d.StartsWith("frmRegistration")).Count())
+                 ' The last hand ends where the eleventh began.
+                 main.cmbSelectHand.SelectedIndex = 9
+                 Assert.Equal("2010", f_gameID)
+                 Assert.Equal("wins Alice 7300", actionList().Split("|"c).Last)
+             End Sub)
+    End Sub
 End Class

@@ -1,0 +1,102 @@
+Imports Xunit
+Imports PokerReplayer
+
+Public Class OddsTests
+
+    <Fact>
+    Public Sub oddsOfTheReplayedHandAndTheMistakesShown()
+        onUi(Sub()
+                 Dim main As frmMain = mainWindow()
+                 main.loadFile(IO.Path.Combine(dataFolder, "party.txt"))
+                 For i As Integer = 1 To 7
+                     click(main.btStepForward)
+                 Next
+                 Assert.Contains(" FLOP ", logLines().Last)
+                 main.TabControl1.SelectedTab = main.tabPokerOdds
+                 Application.DoEvents()
+                 Dim odds As oddsCalculator.cntlOddsCalculator = main.oddsCalculator
+                 odds.butCalculate.PerformClick()
+                 ' Alice's Ah Kd against Carol's Qs Qh on 2c 7h Kc.
+                 Assert.Equal({"EQUITY: 91.2%|Win: 91.2%|Tie: 0%|Lose: 8.8%", "EQUITY: 8.8%|Win: 8.8%|Tie: 0%|Lose: 91.2%"}, results(odds))
+
+                 odds.butClear.PerformClick()
+                 odds.butCalculate.PerformClick()
+                 Assert.Equal("ERROR!" & vbNewLine & "No player has cards.", odds.txtError.Text)
+                 Assert.True(odds.txtError.Visible)
+
+                 ' The unknown card dragged to the first seat, then 46 cards of the pile marked dead
+                 ' with the right button: 7 cards to deal from 6.
+                 mouse(odds, "OnMouseDown", MouseButtons.Left, 725, 525)
+                 mouse(odds, "OnMouseMove", MouseButtons.Left, 466, 41)
+                 mouse(odds, "OnMouseUp", MouseButtons.Left, 466, 41)
+                 For card As Integer = 0 To 45
+                     mouse(odds, "OnMouseDown", MouseButtons.Right, If(card Mod 26 < 13, 75, 405) + 20 * (card Mod 13), If(card < 26, 525, 565))
+                 Next
+                 odds.butCalculate.PerformClick()
+                 Assert.Equal("ERROR!" & vbNewLine & "Too many dead cards.", odds.txtError.Text)
+                 odds.butClear.PerformClick()
+             End Sub)
+    End Sub
+
+    Private Shared Sub mouse(ByVal odds As oddsCalculator.cntlOddsCalculator, ByVal onEvent As String, ByVal button As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(odds.picTable, New Object() {New MouseEventArgs(button, 1, x, y, 0)})
+    End Sub
+
+    Private Shared Function results(ByVal odds As oddsCalculator.cntlOddsCalculator) As IEnumerable(Of String)
+        Return odds.picTable.Controls.OfType(Of TextBox).Where(Function(t) t.Visible).Select(Function(t) t.Text.Replace(vbNewLine, "|"))
+    End Function
+
+    <Fact>
+    Public Sub oddsCountEveryRiverWhenFewCardsAreLeft()
+        ' Aces against kings with one card to come: of the 44 left, only Kh and Kd win for the kings.
+        Dim odds As New oddsCalculator.clsOdds
+        Dim win, lose, tie, equity As Double
+        odds.init()
+        odds.setNumOfPlayers(2)
+        odds.addPlayer(1, "Ah", "Ad")
+        odds.addPlayer(2, "Ks", "Kc")
+        odds.setBoard("2h 7d 9c Jd", "", "", "", "")
+        odds.setDeadCards("")
+        odds.eval()
+        odds.getPlayerWins(1, win, lose, tie, equity)
+        Assert.Equal({42 / 44, 2 / 44, 0, 42 / 44}, {win, lose, tie, equity})
+        odds.getPlayerWins(2, win, lose, tie, equity)
+        Assert.Equal({2 / 44, 42 / 44, 0, 2 / 44}, {win, lose, tie, equity})
+
+        ' A dead king leaves one out of 43; a shared straight on the board ties every river.
+        odds.init()
+        odds.setNumOfPlayers(2)
+        odds.addPlayer(1, "Ah", "Ad")
+        odds.addPlayer(2, "Ks", "Kc")
+        odds.setBoard("2h 7d 9c Jd", "", "", "", "")
+        odds.setDeadCards("Kh")
+        odds.eval()
+        odds.getPlayerWins(2, win, lose, tie, equity)
+        Assert.Equal(1 / 43, win)
+        odds.init()
+        odds.setNumOfPlayers(2)
+        odds.addPlayer(1, "2c", "3c")
+        odds.addPlayer(2, "2d", "3d")
+        odds.setBoard("Th Jd Qs Kh As", "", "", "", "")
+        odds.eval()
+        odds.getPlayerWins(1, win, lose, tie, equity)
+        Assert.Equal({0, 0, 1, 0.5}, {win, lose, tie, equity})
+    End Sub
+
+    <Fact>
+    Public Sub unknownHandsBeforeTheFlopAreDealtAtRandom()
+        ' Aces against any two cards: about 85 %, from random deals.
+        Dim odds As New oddsCalculator.clsOdds
+        Dim win, lose, tie, equity As Double
+        odds.init()
+        odds.setNumOfPlayers(2)
+        odds.addPlayer(1, "Ah", "Ad")
+        odds.addPlayer(2, "", "")
+        odds.setBoard("", "", "", "", "")
+        odds.setDeadCards("")
+        odds.eval()
+        odds.getPlayerWins(1, win, lose, tie, equity)
+        Assert.InRange(equity, 0.82, 0.88)
+        Assert.Equal(1.0, win + lose + tie, 6)
+    End Sub
+End Class
