@@ -46,57 +46,42 @@ Public Class OddsTests
         Return odds.picTable.Controls.OfType(Of TextBox).Where(Function(t) t.Visible).Select(Function(t) t.Text.Replace(vbNewLine, "|"))
     End Function
 
+    ' Win, lose, tie and equity of each hand ("Ah Ad", or "" when not known) on board, with dead cards out.
+    Private Shared Function odds(ByVal hands() As String, ByVal board As String, ByVal dead As String) As List(Of Double())
+        Dim calculator As New oddsCalculator.clsOdds
+        Dim win, lose, tie, equity As Double
+        Dim results As New List(Of Double())
+        calculator.init()
+        calculator.setNumOfPlayers(hands.Length)
+        For n As Integer = 1 To hands.Length
+            calculator.addPlayer(n, Left(hands(n - 1), 2), Mid(hands(n - 1), 4))
+        Next
+        calculator.setBoard(board, "", "", "", "")
+        calculator.setDeadCards(dead)
+        calculator.eval()
+        For n As Integer = 1 To hands.Length
+            calculator.getPlayerWins(n, win, lose, tie, equity)
+            results.Add({win, lose, tie, equity})
+        Next
+        Return results
+    End Function
+
     <Fact>
     Public Sub oddsCountEveryRiverWhenFewCardsAreLeft()
         ' Aces against kings with one card to come: of the 44 left, only Kh and Kd win for the kings.
-        Dim odds As New oddsCalculator.clsOdds
-        Dim win, lose, tie, equity As Double
-        odds.init()
-        odds.setNumOfPlayers(2)
-        odds.addPlayer(1, "Ah", "Ad")
-        odds.addPlayer(2, "Ks", "Kc")
-        odds.setBoard("2h 7d 9c Jd", "", "", "", "")
-        odds.setDeadCards("")
-        odds.eval()
-        odds.getPlayerWins(1, win, lose, tie, equity)
-        Assert.Equal({42 / 44, 2 / 44, 0, 42 / 44}, {win, lose, tie, equity})
-        odds.getPlayerWins(2, win, lose, tie, equity)
-        Assert.Equal({2 / 44, 42 / 44, 0, 2 / 44}, {win, lose, tie, equity})
-
-        ' A dead king leaves one out of 43; a shared straight on the board ties every river.
-        odds.init()
-        odds.setNumOfPlayers(2)
-        odds.addPlayer(1, "Ah", "Ad")
-        odds.addPlayer(2, "Ks", "Kc")
-        odds.setBoard("2h 7d 9c Jd", "", "", "", "")
-        odds.setDeadCards("Kh")
-        odds.eval()
-        odds.getPlayerWins(2, win, lose, tie, equity)
-        Assert.Equal(1 / 43, win)
-        odds.init()
-        odds.setNumOfPlayers(2)
-        odds.addPlayer(1, "2c", "3c")
-        odds.addPlayer(2, "2d", "3d")
-        odds.setBoard("Th Jd Qs Kh As", "", "", "", "")
-        odds.eval()
-        odds.getPlayerWins(1, win, lose, tie, equity)
-        Assert.Equal({0, 0, 1, 0.5}, {win, lose, tie, equity})
+        Dim results As List(Of Double()) = odds({"Ah Ad", "Ks Kc"}, "2h 7d 9c Jd", "")
+        Assert.Equal({42 / 44, 2 / 44, 0, 42 / 44}, results(0))
+        Assert.Equal({2 / 44, 42 / 44, 0, 2 / 44}, results(1))
+        ' A dead king leaves one out of 43; a straight on the board ties every river.
+        Assert.Equal(1 / 43, odds({"Ah Ad", "Ks Kc"}, "2h 7d 9c Jd", "Kh")(1)(0))
+        Assert.Equal({0, 0, 1, 0.5}, odds({"2c 3c", "2d 3d"}, "Th Jd Qs Kh As", "")(0))
     End Sub
 
     <Fact>
     Public Sub unknownHandsBeforeTheFlopAreDealtAtRandom()
         ' Aces against any two cards: about 85 %, from random deals.
-        Dim odds As New oddsCalculator.clsOdds
-        Dim win, lose, tie, equity As Double
-        odds.init()
-        odds.setNumOfPlayers(2)
-        odds.addPlayer(1, "Ah", "Ad")
-        odds.addPlayer(2, "", "")
-        odds.setBoard("", "", "", "", "")
-        odds.setDeadCards("")
-        odds.eval()
-        odds.getPlayerWins(1, win, lose, tie, equity)
-        Assert.InRange(equity, 0.82, 0.88)
-        Assert.Equal(1.0, win + lose + tie, 6)
+        Dim aces() As Double = odds({"Ah Ad", ""}, "", "")(0)
+        Assert.InRange(aces(3), 0.82, 0.88)
+        Assert.Equal(1.0, aces(0) + aces(1) + aces(2), 6)
     End Sub
 End Class

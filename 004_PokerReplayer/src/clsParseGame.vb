@@ -6,21 +6,21 @@ Public Class clsParseGame
     Dim partyPoker As New clsParsePartyPoker
     Dim interPoker As New clsParseInterPoker
     Dim b2b As New clsParseB2B
-    Dim casino As Integer
+    Dim parser As Object            ' the parser of the hand's site
     Dim lastLineWasComment As Boolean
 
     ' casino is the site number from clsGameIDHandler.
     Public Sub newHand(ByVal casino As Integer)
         gameDataClear()
-        Me.casino = casino
         lastLineWasComment = False
         If casino = casinos.partypoker Then
-            partyPoker.initParse()
+            parser = partyPoker
         ElseIf casino = casinos.b2b Then
-            b2b.initParse()
+            parser = b2b
         Else
-            interPoker.initParse()
+            parser = interPoker
         End If
+        parser.initParse()
     End Sub
 
     Public Sub parse(ByVal nline As String)
@@ -48,25 +48,14 @@ Public Class clsParseGame
             Exit Sub
         End If
 
-        If casino = casinos.partypoker Then
-            partyPoker.parse(nline)
-        ElseIf casino = casinos.b2b Then
-            b2b.parse(nline)
-        Else
-            interPoker.parse(Replace(nline, "*", "-"))
-        End If
+        If parser Is interPoker Then nline = Replace(nline, "*", "-")
+        parser.parse(nline)
     End Sub
 
     Public Sub endHand()
         Dim i, seat As Integer
 
-        If casino = casinos.partypoker Then
-            partyPoker.endParse()
-        ElseIf casino = casinos.b2b Then
-            b2b.endParse()
-        Else
-            interPoker.endParse()
-        End If
+        parser.endParse()
 
         ' Seated players who act, or whose cards are known, are in the hand.
         For seat = 1 To 10
