@@ -47,6 +47,7 @@ Public Class JobTests
                  Assert.Contains("Bob wins $60 from side pot #1", log)
                  Assert.Contains("Carol wins $180 from main pot", log)
                  Assert.Equal("Alice holds jacks here." & vbCrLf & "Watch the all-in.", main.txtComments.Text)
+                 Assert.Contains("MessageBoxForm: A side pot is coming.", dialogsSeen)
              End Sub)
     End Sub
 
@@ -104,8 +105,10 @@ Public Class JobTests
     Public Sub chooseAHandWithTheButtonsAndTheList()
         onUi(Sub()
                  Dim main As frmMain = mainWindow()
+                 main.showOppCards(False)
                  answer(Sub() main.loadFile(dataFile("b2b.txt")))
                  Assert.Contains("MessageBoxForm: Two hands from the B2B network", dialogsSeen)
+                 Assert.True(main.menu_showOpp.Checked And main.pokerTable.showOppCards)
                  click(main.btNext)
                  Assert.Equal("7002", f_gameID)
                  Assert.Equal("7002", main.cmbSelectHand.SelectedItem)
@@ -125,6 +128,9 @@ Public Class JobTests
                  main.menu_newFromClip.PerformClick()
                  Assert.Equal({"5001", "5002"}, main.cmbSelectHand.Items.Cast(Of String))
                  Assert.True(main.hh.flagChangedButNotSaved)
+                 ' The header lines: ">>hero=Bob" and ">>seats=6".
+                 Assert.Equal("Bob", f_heroName)
+                 Assert.Equal(6, f_numOfSeats)
 
                  Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {dataFile("party.txt")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
                  GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.pokerTable.picTable, New Object() {drop})

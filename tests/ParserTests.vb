@@ -46,9 +46,10 @@ Public Class ParserTests
         Assert.Equal(100, f_ante)
         Assert.Equal("postsAnte Alice 100|smallBlind Carol 100|bigBlind Alice 200|dealing |" &
                      "cmd_textComment |rasies_amountAddedToOwnStack Bob 1000|allin_amountAddedToOWnStack Carol 5800|" &
-                     "calls_amountAddedToOWnStack Alice 5700|calls_amountAddedToOWnStack Bob 4900|dealing |bets Alice 3000|" &
+                     "calls_amountAddedToOWnStack Alice 5700|calls_amountAddedToOWnStack Bob 4900|dealing |cmd_messageBox |bets Alice 3000|" &
                      "allin_amountAddedToOWnStack Bob 9000|folds Alice|uncalledBetsReturned Bob 6000|dealing |dealing |" &
                      "shows Carol|shows Bob|wins Bob 6000 pot1|wins Carol 18000", actionList())
+        Assert.Equal("A side pot is coming.", f_actions(11).txt)
         Assert.Equal("Alice holds jacks here." & vbCrLf & "Watch the all-in.", f_actions(5).txt)
         Assert.Equal(38, f_seatCard1(3)) ' As: the spades are 26 to 38
         Assert.Equal(New Integer() {39, 5, 50, 33, 14}, New Integer() {f_commcard1, f_commcard2, f_commcard3, f_commcard4, f_commcard5})
