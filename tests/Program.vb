@@ -67,9 +67,13 @@ Public Module Program
             ' hand-history folders under the program-files folder, which is "" under Mono.
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.prp", False)
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\prp File", False)
-            For Each folder As String In historyFolders
-                IO.Directory.CreateDirectory(folder)
-            Next
+            Try
+                For Each folder As String In historyFolders
+                    IO.Directory.CreateDirectory(folder)
+                Next
+            Catch ex As UnauthorizedAccessException
+                ' Not root: only the history-folder test fails.
+            End Try
             main = PokerReplayer.My.MyProject.Forms.frmMain
             main.oddsCalculator.GetType().GetField("imageFolderPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main.oddsCalculator, PokerReplayer.modGeneral.imageFolderPath)
             answer(Sub() main.Show(), AddressOf registerLater)
