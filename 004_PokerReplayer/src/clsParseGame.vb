@@ -61,11 +61,12 @@ Public Class clsParseGame
         For seat = 1 To 10
             If f_seatNames(seat) <> "" Then
                 f_seatIsPlaying(seat) = f_seatCard1(seat) >= 0
-                For i = 1 To f_actions.Count
-                    If LCase(f_actions(i).name) = LCase(f_seatNames(seat)) Then f_seatIsPlaying(seat) = True
-                Next
                 If f_numOfSeats < seat Then f_numOfSeats = seat
             End If
+        Next
+        For i = 1 To f_actions.Count
+            seat = playerSeat(f_actions(i).name)
+            If seat > 0 Then f_seatIsPlaying(seat) = True
         Next
 
         ' The table takes the ante from every player at once, so one postsAnte action is kept.
