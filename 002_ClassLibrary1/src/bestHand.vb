@@ -62,7 +62,7 @@ Public Module bestHand
     End Sub
 
     'make simple function to find best Omaha High of 9 cards. Call core functions to the rest
-    Private Sub bestOmahaHiOutOfNine(ByVal c1 As Integer, ByVal c2 As Integer, ByVal c3 As Integer, ByVal c4 As Integer, ByVal c5 As Integer, ByVal c6 As Integer, ByVal c7 As Integer, ByVal c8 As Integer, ByVal c9 As Integer, ByVal v1 As Boolean, ByVal v2 As Boolean, ByVal v3 As Boolean, ByVal v4 As Boolean, ByVal v5 As Boolean, ByVal v6 As Boolean, ByVal v7 As Boolean, ByVal v8 As Boolean, ByVal v9 As Boolean, ByRef txt As String)
+    Private Sub bestOmahaHiOutOfNine(ByVal c1 As Integer, ByVal c2 As Integer, ByVal c3 As Integer, ByVal c4 As Integer, ByVal c5 As Integer, ByVal c6 As Integer, ByVal c7 As Integer, ByVal c8 As Integer, ByVal c9 As Integer, ByRef v1 As Boolean, ByRef v2 As Boolean, ByRef v3 As Boolean, ByRef v4 As Boolean, ByRef v5 As Boolean, ByRef v6 As Boolean, ByRef v7 As Boolean, ByRef v8 As Boolean, ByRef v9 As Boolean, ByRef txt As String)
         ' Each hand tried takes exactly two of c1..c4 and three of c5..c9, giving 6 x 10 = 60
         ' hands.
         Dim c(9) As Integer
@@ -127,9 +127,9 @@ Public Module bestHand
     End Sub
 
     'make simple function to find best Omaha Low of 9 cards. Call core functions to the rest
-    Private Sub bestOmahaLowOutOfNine(ByVal c1 As Integer, ByVal c2 As Integer, ByVal c3 As Integer, ByVal c4 As Integer, ByVal c5 As Integer, ByVal c6 As Integer, ByVal c7 As Integer, ByVal c8 As Integer, ByVal c9 As Integer, ByVal v1 As Boolean, ByVal v2 As Boolean, ByVal v3 As Boolean, ByVal v4 As Boolean, ByVal v5 As Boolean, ByVal v6 As Boolean, ByVal v7 As Boolean, ByVal v8 As Boolean, ByVal v9 As Boolean)
-        ' Same two-from-four, three-from-five choice as the high version, but the lowest score
-        ' wins.
+    Private Sub bestOmahaLowOutOfNine(ByVal c1 As Integer, ByVal c2 As Integer, ByVal c3 As Integer, ByVal c4 As Integer, ByVal c5 As Integer, ByVal c6 As Integer, ByVal c7 As Integer, ByVal c8 As Integer, ByVal c9 As Integer, ByRef v1 As Boolean, ByRef v2 As Boolean, ByRef v3 As Boolean, ByRef v4 As Boolean, ByRef v5 As Boolean, ByRef v6 As Boolean, ByRef v7 As Boolean, ByRef v8 As Boolean, ByRef v9 As Boolean)
+        ' Same two-from-four, three-from-five choice as the high version, but the lowest low
+        ' score wins.
         Dim c(9) As Integer
         Dim v(5) As Integer
         Dim flag(9) As Boolean
@@ -154,7 +154,7 @@ Public Module bestHand
                 For d = 5 To 7
                     For e = d + 1 To 8
                         For f = e + 1 To 9
-                            sc = score(c(a), c(b), c(d), c(e), c(f), s)
+                            sc = lowScore(c(a), c(b), c(d), c(e), c(f))
                             If sc < bestScore Then
                                 bestScore = sc
                                 v(1) = c(a)
@@ -280,7 +280,7 @@ Public Module bestHand
         'Is it a flush
         If flush Then
             txt = "Flush, " & cardNumberToName(val1) & " high"
-            score = gScore(5, val1)
+            score = gScore(5, val1, val2, val3, val4, val5)
             Exit Function
         End If
         If straight Then
@@ -348,6 +348,21 @@ Public Module bestHand
         'high card
         txt = "High card " & cardNumberToName(val1)
         score = gScore(0, val1, val2, val3, val4, val5)
+    End Function
+
+    'Generates a low score to 5 cards: aces count low, straights and flushes don't count, and
+    'the lower the score, the better the low hand. Pairs rank a hand above every hand without one.
+    Private Function lowScore(ByVal s1 As Integer, ByVal s2 As Integer, ByVal s3 As Integer, ByVal s4 As Integer, ByVal s5 As Integer) As Integer
+        Dim v() As Integer = {(s1 + 1) Mod 13, (s2 + 1) Mod 13, (s3 + 1) Mod 13, (s4 + 1) Mod 13, (s5 + 1) Mod 13}
+        Dim pairs As Integer = 0
+        Dim i As Integer
+        'sort the values in descending order, the ace (0) last
+        Array.Sort(v)
+        Array.Reverse(v)
+        For i = 0 To 3
+            If v(i) = v(i + 1) Then pairs += 1
+        Next
+        lowScore = gScore(pairs, v(0), v(1), v(2), v(3), v(4))
     End Function
 
     'Calculate generalised score

@@ -27,8 +27,8 @@ Public Class clsDrawTable
     Private card_height As Int32
     Private card_width As Int32
     'Card Pictures
-    Private cards As New ImageList
-    Private cardsDark As New ImageList
+    Private cards As New ImageList With {.ColorDepth = ColorDepth.Depth32Bit}
+    Private cardsDark As New ImageList With {.ColorDepth = ColorDepth.Depth32Bit}
     Private cardSmallBack As Bitmap
     Private cardBigBack As Bitmap
     Private cardMystery As Bitmap
@@ -392,6 +392,8 @@ Public Class clsDrawTable
         ' records. The result is always 32bpp premultiplied ARGB, the format used for every
         ' cut-out.
         gr.DrawImage(tempPict, imageRect, imageRect, GraphicsUnit.Pixel)
+        gr.Dispose()
+        tempPict.Dispose()
 
         Return resPict
     End Function
@@ -452,15 +454,22 @@ Public Class clsDrawTable
         gr = Graphics.FromImage(newImage)
 
         gr.Clear(Color.Brown)
-        gr.DrawString(text, _
-                          New Font("Verdana", 10), Brushes.LightYellow, 2, 2)
+        Using labelFont As New Font("Verdana", 10)
+            gr.DrawString(text, _
+                              labelFont, Brushes.LightYellow, 2, 2)
+        End Using
+        gr.Dispose()
 
-        ' The label object is created once at (10, 5). Later calls only swap its image.
+        ' The label object is created once at (10, 5), from a copy of the image. Later calls only
+        ' swap its image; the replaced one is drawn by no saved screen, since newGame clears them.
         If txtCasinNameHandle < 0 Then
             txtCasinNameHandle = draw.newObject(newImage, 1, -1)
+            newImage.Dispose()
             draw.objectPos(txtCasinNameHandle) = New Point(10, 5)
         Else
+            Dim oldImage As Bitmap = draw.objectImage(txtCasinNameHandle)
             draw.objectImage(txtCasinNameHandle) = newImage
+            oldImage.Dispose()
         End If
 
         draw.objectVisible(txtCasinNameHandle) = True
@@ -658,9 +667,11 @@ Public Class clsDrawTable
     ' *****************************************Header************************************
 
     Public Sub setHeader(ByVal txt As String)
-        ' The image is reloaded from disk on every call. The panel takes its size from the image
-        ' and is fixed at (328, 8).
+        ' The image is reloaded from disk on every call, and the one it replaces is disposed. The
+        ' panel takes its size from the image and is fixed at (328, 8).
+        Dim oldImage As Image = panelHeader.BackgroundImage
         panelHeader.BackgroundImage = Bitmap.FromFile(imageFolderPath & "infobox.bmp")
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         txtHeader.Text = txt
         panelHeader.Width = panelHeader.BackgroundImage.Width
         panelHeader.Height = panelHeader.BackgroundImage.Height
@@ -881,6 +892,7 @@ Public Class clsDrawTable
             x2 += c(i).Width
 
         Next i
+        resGraphics.Dispose()
 
 
         Return resPict

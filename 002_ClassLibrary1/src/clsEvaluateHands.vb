@@ -80,7 +80,7 @@ Public Class clsEvaluateHands
 
 
     'Return String of Hand Text Given Five Cards
-    Public Function handToText(ByVal c1 As Integer, ByVal c2 As Integer, ByVal c3 As Integer, ByVal c4 As Integer, ByVal c5 As Integer) As Integer
+    Public Function handToText(ByVal c1 As Integer, ByVal c2 As Integer, ByVal c3 As Integer, ByVal c4 As Integer, ByVal c5 As Integer) As String
         Dim Z5, Z0, Z1, Z2, Z3, Z4 As Integer
 
         'Get Hand Text
@@ -99,7 +99,9 @@ Public Class clsEvaluateHands
             Case 5
                 Return "Flush, " & cardNumberToName(Z0) & " high"
             Case 4
-                Return "Straight, " & cardNumberToName(Z4) & " to " & cardNumberToName(Z0)
+                ' Only the top card is kept for a straight. The low card is four below it, and
+                ' (Z0 + 9) Mod 13 gives the Ace (12) for the Five-high straight.
+                Return "Straight, " & cardNumberToName((Z0 + 9) Mod 13) & " to " & cardNumberToName(Z0)
             Case 3
                 Return "Three of a kind, " & cardNumberToNames(Z0)
             Case 2

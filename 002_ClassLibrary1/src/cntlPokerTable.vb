@@ -412,8 +412,8 @@ Public Class cntlPokerTable
 
         Dim pidx As Integer
 
-        ' The seat is mapped as given; seatOffset is not added here.
-        pidx = seatToIdx(seat)
+        ' The seat is rotated by seatOffset as in setPlayer.
+        pidx = seatToIdx(addSeatOffset(seat))
 
         active = (seat <= tableSize) And cg.players(pidx).isPlaying And cg.players(pidx).isStillPlaying
 
