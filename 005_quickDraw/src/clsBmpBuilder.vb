@@ -11,6 +11,11 @@ Public Class clsBmpBuilder
     Dim group As New Collection
 
     Sub newGroup()
+        Dim data As groupBuildData
+        ' The pictures of the last group were drawn into its bitmap by groupFinished.
+        For Each data In group
+            data.img.Dispose()
+        Next
         group.Clear()
         ' Start values let the first groupAdd set the bounds. With an empty group,
         ' getCurrentGroupSize gives negative sizes.

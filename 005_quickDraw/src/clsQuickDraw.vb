@@ -253,8 +253,9 @@ Public Class clsQuickDraw
         If objects.Count = 0 Then Exit Sub
         graphicStage.DrawImageUnscaled(bmpBackground, 0, 0)
         pbCanvas.Refresh()
+        ' A bitmap that a saved screen still holds is left to it.
         For i = 1 To objects.Count
-            objects.Item(i).objGraphics.Dispose()
+            If Not isInSavedScreen(objects.Item(i)) Then objects.Item(i).objGraphics.Dispose()
         Next
         objects.Clear()
     End Sub
@@ -464,17 +465,18 @@ nextObj:
         Public ylast As Integer
     End Class
 
-    Private mvartotalTime As Integer
-    Private mvarnumofSteps As Integer
+    Private mvartotalTime As Integer = 100
+    Private mvarnumofSteps As Integer = 10
     Private ani As New Collection
 
     ''' <summary>
-    ''' A negative argument takes the default, and any queued moves are discarded.
+    ''' A negative argument takes the default, as does zero steps, and any queued moves are
+    ''' discarded.
     ''' </summary>
     Public Sub animateInit(Optional ByVal totalTime As Integer = -1, Optional ByVal numOfSteps As Integer = -1)
         If totalTime < 0 Then totalTime = 100
         mvartotalTime = totalTime
-        If numOfSteps < 0 Then numOfSteps = 10
+        If numOfSteps < 1 Then numOfSteps = 10
         mvarnumofSteps = numOfSteps
         ani.Clear()
     End Sub
@@ -486,9 +488,10 @@ nextObj:
         lAni = New aniData
         With lAni
             ' Integer assignment rounds the quotient to even. For example, 25 px over 10 steps
-            ' gives 2.5, which becomes 2, and 5 px over 10 steps gives 0.5, which becomes 0.
-            .xstep = (xTarget - objects.Item(key).x) / mvarnumofSteps
-            .ystep = (yTarget - objects.Item(key).y) / mvarnumofSteps
+            ' gives 2.5, which becomes 2, and 5 px over 10 steps gives 0.5, which becomes 0. The
+            ' drawn position x already holds the offset, so it is added to the target here too.
+            .xstep = (xTarget + objects.Item(key).xOffset - objects.Item(key).x) / mvarnumofSteps
+            .ystep = (yTarget + objects.Item(key).yOffset - objects.Item(key).y) / mvarnumofSteps
             .xpos = objects.Item(key).x
             .ypos = objects.Item(key).y
             ' The stored target includes the offset, so it is in drawn coordinates like x and y.
@@ -497,8 +500,9 @@ nextObj:
             .objlist = key
         End With
 
-        ' A move whose steps both round to zero is not queued, so that object stays where it is.
-        If lAni.xstep = 0 And lAni.ystep = 0 Then Exit Sub
+        ' An object already at its target is not queued. A move shorter than one pixel a step is
+        ' queued with zero steps, and the last step puts it on its target.
+        If lAni.xtarget = lAni.xpos And lAni.ytarget = lAni.ypos Then Exit Sub
         ani.Add(lAni)
     End Sub
 
@@ -599,6 +603,15 @@ nextObj:
     Public Sub clearSavedScreens()
         savedScreens.Clear()
     End Sub
+
+    Private Function isInSavedScreen(ByVal obj As objectData) As Boolean
+        Dim screen As Collection
+        Dim key As String = CStr(obj.key)
+        For Each screen In savedScreens
+            If screen.Contains(key) AndAlso screen.Item(key).objGraphics Is obj.objGraphics Then Return True
+        Next
+        Return False
+    End Function
 
     Public Function saveScreen() As Integer
         Dim key As String
