@@ -129,7 +129,8 @@ Public Class handHistoryEditor
         Dim fileName As String
 
         SaveFileDialog1.Filter = "Poker Replayer (*.prp)|*.prp|Text (*.txt)|*.txt"
-        SaveFileDialog1.ShowDialog()
+        ' Cancel saves nothing, even when the dialog still holds the last file name.
+        If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return False
         fileName = SaveFileDialog1.FileName
 
         If fileName = "" Then Return False
@@ -245,8 +246,8 @@ failure:
                     Else
                         Do
                             mystr = mystream.ReadLine()
-                        Loop While mystr <> Nothing AndAlso Mid$(mystr, 1, 8) <> "--------"
-                        If mystr = Nothing Then mystream.Close() : Return False
+                        Loop While mystr IsNot Nothing AndAlso Mid$(mystr, 1, 8) <> "--------"
+                        If mystr Is Nothing Then mystream.Close() : Return False
 
                         If UBound(splitLine) >= 3 Then
                             If Trim(splitLine(3)) = "protected" Then
@@ -383,8 +384,8 @@ textFile:
         ' Replace acts only when the current selection already matches findText, ignoring case,
         ' which is normally after a Find.
         If LCase(rtb.SelectedText) <> LCase(findText) Then Exit Sub
-        rtb.SelectedText = replaceText
         pos1 = rtb.SelectionStart + Len(replaceText)
+        rtb.SelectedText = replaceText
         ' The next match is selected, ready for another Replace.
         pos1 = rtb.Find(findText, pos1, RichTextBoxFinds.None)
         If pos1 >= 0 Then rtb.Select(pos1, Len(findText))
@@ -404,9 +405,9 @@ textFile:
             If pos1 < 0 Then Exit While
             rtb.Select(pos1, Len(findText))
             rtb.SelectedText = replaceText
-            ' The search resumes after the inserted text, so a replacement that contains findText,
-            ' like "a" to "aa", is not matched again.
-            pos2 = rtb.SelectionStart + Len(replaceText)
+            ' The search resumes right after the inserted text, so a replacement that contains
+            ' findText, like "a" to "aa", is not matched again.
+            pos2 = pos1 + Len(replaceText)
         End While
         rtb.Focus()
         Cursor.Current = Cursors.Default
