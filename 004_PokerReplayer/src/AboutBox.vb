@@ -11,6 +11,12 @@ Partial Public Class AboutBox
         Me.BackgroundImage = Image.FromFile(imageFolderPath & "about.bmp")
     End Sub
 
+    Private Sub AboutBox_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        ' Load reads the image again at the next showing.
+        Me.BackgroundImage.Dispose()
+        Me.BackgroundImage = Nothing
+    End Sub
+
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
         Me.Close()
     End Sub

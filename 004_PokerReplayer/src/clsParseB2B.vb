@@ -391,9 +391,9 @@ Public Class clsParseB2B
             ' parsing example "Player1 wins $0.4 from the side pot 1"
             m = sp.readMoneyB2B()
             If m <= 0 Then Return False
-            ' Only the word right after the amount is checked for "side". The side pot number is
-            ' not kept, so every side pot win gets 1.
-            If sp.readWord() = "side" Then side = 1 Else side = 0
+            ' "side" anywhere after the amount marks a side pot. The side pot number is not kept,
+            ' so every side pot win gets 1.
+            If sp.jumpToAfterString("side") Then side = 1 Else side = 0
             addToActions(gameActions.wins, seatName, m, side, "")
             Return True
         End If

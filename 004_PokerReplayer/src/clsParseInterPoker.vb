@@ -80,11 +80,12 @@ Public Class clsParseInterPoker
             End If
             f_gameID = s1
 
-            ' The generic "limit" test must stay last so the explicit NL, PL and FL abbreviations
-            ' win. If nothing matches, f_limit keeps its previous value.
-            If sp.findString("nl") Then
+            ' The generic "limit" test must stay last so the explicit NL, PL and FL abbreviations,
+            ' and "no limit" and "pot limit" written out, win. If nothing matches, f_limit keeps
+            ' its previous value.
+            If sp.findString("nl") Or sp.findString("no limit") Then
                 f_limit = "NL"
-            ElseIf sp.findString("pl") Then
+            ElseIf sp.findString("pl") Or sp.findString("pot limit") Then
                 f_limit = "PL"
             ElseIf sp.findString("fl") Then
                 f_limit = "FL"
@@ -128,6 +129,9 @@ Public Class clsParseInterPoker
             End If
             If s1 = """" Then
                 f_tableName = sp.readUntilChar("""")
+            ElseIf s1 = ChrW(&H2018) Then
+                ' A name in single curly quotes, as in the second example.
+                f_tableName = sp.readUntilChar(ChrW(&H2019))
             Else
                 ' Without an opening quote, the word just read is the start of the name, so it is
                 ' read again. The name then runs up to the first bracket.
@@ -187,7 +191,7 @@ Public Class clsParseInterPoker
         If s1 = "nl" Or s1 = "fl" Or s1 = "pl" Then
             If sp.findString("hold'em") Then
                 f_gameType = gameTypes.TexasHoldem
-            ElseIf sp.findString("omahahi") Then
+            ElseIf sp.findString("omahahilo") Then
                 f_gameType = gameTypes.OmahaHiLow
             ElseIf sp.findString("omaha") Then
                 f_gameType = gameTypes.Omaha
@@ -214,7 +218,7 @@ Public Class clsParseInterPoker
         If InStr("0123456789$", Left(s1, 1)) > 0 Then
             If sp.findString("hold'em") Then
                 f_gameType = gameTypes.TexasHoldem
-            ElseIf sp.findString("omahahi") Then
+            ElseIf sp.findString("omahahilo") Then
                 f_gameType = gameTypes.OmahaHiLow
             ElseIf sp.findString("omaha") Then
                 f_gameType = gameTypes.Omaha
@@ -226,9 +230,9 @@ Public Class clsParseInterPoker
                 Return False
             End If
 
-            If sp.findString("nl") Then
+            If sp.findString("nl") Or sp.findString("no limit") Then
                 f_limit = "NL"
-            ElseIf sp.findString("pl") Then
+            ElseIf sp.findString("pl") Or sp.findString("pot limit") Then
                 f_limit = "PL"
             ElseIf sp.findString("fl") Then
                 f_limit = "FL"

@@ -215,7 +215,7 @@ skipthisline:
 
             If sp.findString("hold'em") = True Then
                 f_gameType = gameTypes.TexasHoldem
-            ElseIf sp.findString("omahahi") = True Then
+            ElseIf sp.findString("omahahilo") = True Then
                 f_gameType = gameTypes.OmahaHiLow
             ElseIf sp.findString("omaha") = True Then
                 f_gameType = gameTypes.Omaha
@@ -267,7 +267,7 @@ skipthisline:
             'limit amount and money - in other words, this is a game header
             If sp.findString("hold'em") = True Then
                 f_gameType = gameTypes.TexasHoldem
-            ElseIf sp.findString("omahahi") = True Then
+            ElseIf sp.findString("omahahilo") = True Then
                 f_gameType = gameTypes.OmahaHiLow
             ElseIf sp.findString("omaha") = True Then
                 f_gameType = gameTypes.Omaha
@@ -280,9 +280,9 @@ skipthisline:
             End If
 
             ' If no limit word is found, f_limit keeps its previous value.
-            If sp.findString("nl") = True Then
+            If sp.findString("nl") = True Or sp.findString("no limit") = True Then
                 f_limit = "NL"
-            ElseIf sp.findString("pl") = True Then
+            ElseIf sp.findString("pl") = True Or sp.findString("pot limit") = True Then
                 f_limit = "PL"
             ElseIf sp.findString("fl") = True Then
                 f_limit = "FL"

@@ -44,9 +44,11 @@ Public Class cntrlMySlider
         If e.X < picK.Left And currentValue > 0 Then
             currentValue = currentValue - 1
             drawSlider()
+            RaiseEvent Change(currentValue)
         ElseIf e.X > picK.Left + picK.Width And currentValue < SLIDERMAXVALUE Then
             currentValue = currentValue + 1
             drawSlider()
+            RaiseEvent Change(currentValue)
         End If
 
     End Sub

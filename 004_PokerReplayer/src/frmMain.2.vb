@@ -299,9 +299,10 @@ Partial Public Class frmMain
         Dim i As Integer
 
         Call stopPlay()
-        ' The change flag is cleared on entering this tab. Returning to the table tab then reruns
-        ' findGames only if the text was edited in between.
-        hh.HHhasBeenChanged = False
+        ' The change flag is cleared on coming from the table tab, which has read the text.
+        ' Returning to the table tab then reruns findGames only if the text was edited or loaded
+        ' since it was last read.
+        If activeTab = 0 Then hh.HHhasBeenChanged = False
         activeTab = 2
         ' Odds are filled in only for Texas Hold'em while playStatus is 1. In every other case the
         ' calculator keeps its previous content.
@@ -343,9 +344,10 @@ Partial Public Class frmMain
             BeginInvoke(New MethodInvoker(Sub() TabControl1.SelectedIndex = 0))
             Exit Sub
         End If
-        activeTab = 1
         Call stopPlay()
-        hh.HHhasBeenChanged = False
+        ' Cleared only on coming from the table tab, as on entering the odds tab.
+        If activeTab = 0 Then hh.HHhasBeenChanged = False
+        activeTab = 1
         ' Positions 2 through Count scroll to that action's line. Any other position, including
         ' the first action, scrolls to the start of the current game.
         If f_actions_pointer > 1 And f_actions_pointer <= f_actions.Count Then

@@ -575,7 +575,7 @@ Partial Public Class frmMain
             .ContentType = "Poker Replayer"
             .FullName = "Poker Replayer Hand History"
             .ProperName = "prp File"
-            .AddCommand("open", appPath & "pokerreplayer.exe %1")
+            .AddCommand("open", """" & appPath & "pokerreplayer.exe"" ""%1""")
             .Create()
         End With
 

@@ -130,6 +130,8 @@ Module modGeneral
         Dim srcRect As New System.Drawing.Rectangle(0, 0, bmp.Width, bmp.Height)
 
         gr.DrawImage(bmp, srcRect, srcRect, System.Drawing.GraphicsUnit.Pixel) 'don't scale
+        gr.Dispose()
+        bmp.Dispose()
 
         Return bmpTo32bpp
 
