@@ -297,6 +297,8 @@ Public Class cntlOddsCalculator
         ' Copies pixel for pixel into 32bpp premultiplied ARGB, the same format as the card
         ' clones, regardless of the file's own resolution.
         destGraphic.DrawImage(srcImage, rect, rect, GraphicsUnit.Pixel)
+        destGraphic.Dispose()
+        srcImage.Dispose()
         Return destImage
     End Function
 
@@ -307,6 +309,8 @@ Public Class cntlOddsCalculator
         destGraphic.FillRectangle(Brushes.Black, New Rectangle(0, 0, picTable.Width, picTable.Height))
         Dim rect As New Rectangle(0, 0, srcImage.Width, srcImage.Height)
         destGraphic.DrawImage(srcImage, rect, rect, GraphicsUnit.Pixel)
+        destGraphic.Dispose()
+        srcImage.Dispose()
         draw.setBackground(destImage)
     End Sub
 
@@ -448,6 +452,7 @@ Public Class cntlOddsCalculator
         clearTexts()
         returnCards()
         setTableSize(10)
+        cmbNumOfChairs.SelectedIndex = 4
     End Sub
 
     Private Sub cardDeadInvert(ByVal card As Integer)
