@@ -65,6 +65,10 @@ Public Class JobTests
                  Assert.Equal(IO.File.ReadAllLines(dataFile("interpoker.txt")), lines.Skip(10))
                  Assert.Equal(saved, PokerReplayer.My.Settings.file1)
                  Assert.False(main.hh.flagChangedButNotSaved)
+                 ' Save again, cancelled: the file stays as it is.
+                 IO.File.AppendAllText(saved, "kept")
+                 answer(Sub() main.menu_save.PerformClick())
+                 Assert.EndsWith("kept", IO.File.ReadAllText(saved))
                  main.loadFile(saved)
                  Assert.Equal({"5001", "5002"}, main.cmbSelectHand.Items.Cast(Of String))
                  Assert.True(main.tabHandHistory.Enabled)
@@ -88,6 +92,10 @@ Public Class JobTests
                  Dim onMouseDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                  onMouseDown.Invoke(main.sliderSpeed.picSlider, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 110, 5, 0)})
                  Assert.Equal(4, PokerReplayer.My.Settings.speed)
+                 ' Beside the knob, where the nearest place is the knob's own: one step toward the click.
+                 onMouseDown.Invoke(main.sliderSpeed.picSlider, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 98, 5, 0)})
+                 Assert.Equal(3, PokerReplayer.My.Settings.speed)
+                 onMouseDown.Invoke(main.sliderSpeed.picSlider, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 110, 5, 0)})
                  PokerReplayer.My.Settings.stopBetweenHands = True
                  click(main.btPlay)
                  Dim until As Date = Now.AddSeconds(20)
@@ -97,6 +105,8 @@ Public Class JobTests
                  Loop
                  Assert.Contains("Alice wins $73", logLines())
                  Assert.Contains("Bob said: ""nice hand""", logLines())
+                 ' The cards of the winning hand are raised in the highlight sheet's own colour: the Kc.
+                 Assert.Equal(Color.FromArgb(255, 255, 192).ToArgb, CType(main.pokerTable.picTable.Image, Bitmap).GetPixel(380, 200).ToArgb)
                  Assert.Equal("1001", main.cmbSelectHand.SelectedItem)
              End Sub)
     End Sub
@@ -178,12 +188,27 @@ Public Class JobTests
                  find.butCancel.PerformClick()
                  Assert.DoesNotContain("Carol", main.hh.rtb.Text)
 
+                 ' By way of the odds tab, the Table tab still reads the changed text.
+                 main.TabControl1.SelectedTab = main.tabPokerOdds
+                 Application.DoEvents()
                  main.TabControl1.SelectedTab = main.tabPokerTable
                  Application.DoEvents()
                  Assert.True(main.hh.flagChangedButNotSaved)
                  Assert.Equal(1, f_actions.Cast(Of Object).Count(Function(a) a.action = gameActions.cmd_textComment AndAlso a.txt = "Raise first in"))
                  Assert.Equal(0, f_actions.Cast(Of Object).Count(Function(a) a.action = gameActions.chats))
                  Assert.Equal("Dave", f_seatNames(3))
+
+                 ' Replace, then Replace All, with matches side by side and at the end of the text.
+                 main.hh.rtb.Text = "Bob: ** go **"
+                 main.hh.rtb.Select(5, 1)
+                 main.hh.butFind.PerformClick()
+                 find.txtFind.Text = "*"
+                 find.txtReplaceWith.Text = "#"
+                 find.butReplace.PerformClick()
+                 Assert.Equal({"Bob: #* go **", "6"}, {main.hh.rtb.Text, CStr(main.hh.rtb.SelectionStart)})
+                 find.butReplaceAll.PerformClick()
+                 find.butCancel.PerformClick()
+                 Assert.Equal("Bob: ## go ##", main.hh.rtb.Text)
              End Sub)
     End Sub
 
@@ -320,7 +345,7 @@ Public Class JobTests
                  Assert.Equal("prp File", classes.OpenSubKey(".prp").GetValue(""))
                  Assert.Equal("Poker Replayer", classes.OpenSubKey(".prp").GetValue("Content Type"))
                  Assert.Equal("Poker Replayer Hand History", classes.OpenSubKey("prp File").GetValue(""))
-                 Assert.Equal(testFolder & "pokerreplayer.exe %1", classes.OpenSubKey("prp File\shell\open\command").GetValue(""))
+                 Assert.Equal("""" & testFolder & "pokerreplayer.exe"" ""%1""", classes.OpenSubKey("prp File\shell\open\command").GetValue(""))
              End Sub)
     End Sub
 

@@ -7,7 +7,11 @@ Public Class OddsTests
     Public Sub oddsOfTheReplayedHandAndTheMistakesShown()
         onUi(Sub()
                  Dim main As frmMain = mainWindow()
+                 ' The hero, Alice on seat 1, turned to the front of the table.
+                 Dim heroToFront As Boolean = PokerReplayer.My.Settings.heroToFront
+                 PokerReplayer.My.Settings.heroToFront = True
                  main.loadFile(IO.Path.Combine(dataFolder, "party.txt"))
+                 PokerReplayer.My.Settings.heroToFront = heroToFront
                  For i As Integer = 1 To 7
                      click(main.btStepForward)
                  Next
@@ -15,6 +19,9 @@ Public Class OddsTests
                  main.TabControl1.SelectedTab = main.tabPokerOdds
                  Application.DoEvents()
                  Dim odds As oddsCalculator.cntlOddsCalculator = main.oddsCalculator
+                 ' Each player keeps his own seat: Alice's Ah on seat 1.
+                 Assert.True(odds.ds_seatActive(1))
+                 Assert.Equal(12, odds.ds_seatCard1(1))
                  odds.butCalculate.PerformClick()
                  ' Alice's Ah Kd against Carol's Qs Qh on 2c 7h Kc.
                  Assert.Equal({"EQUITY: 91.2%|Win: 91.2%|Tie: 0%|Lose: 8.8%", "EQUITY: 8.8%|Win: 8.8%|Tie: 0%|Lose: 91.2%"}, results(odds))
@@ -35,6 +42,13 @@ Public Class OddsTests
                  odds.butCalculate.PerformClick()
                  Assert.Equal("ERROR!" & vbNewLine & "Too many dead cards.", odds.txtError.Text)
                  odds.butClear.PerformClick()
+
+                 ' Back on the Table tab the hand goes on from the flop.
+                 main.TabControl1.SelectedTab = main.tabPokerTable
+                 Application.DoEvents()
+                 Dim board(4) As Integer
+                 main.pokerTable.get_currentCommunityCards(board(0), board(1), board(2), board(3), board(4))
+                 Assert.Equal({39, 5, 50, -1, -1}, board)
              End Sub)
     End Sub
 

@@ -12,12 +12,15 @@ Public Class ParserTests
     Private Shared Sub parseHand(ByVal file As String, ByVal casino As Integer, ByVal start As String)
         Dim lines() As String = IO.File.ReadAllLines(IO.Path.Combine(Program.dataFolder, file))
         Dim i As Integer = Array.FindIndex(lines, Function(l) l.Contains(start))
+        parseLines(casino, lines.Skip(i).TakeWhile(Function(l) l <> ""))
+    End Sub
+
+    Private Shared Sub parseLines(ByVal casino As Integer, ByVal lines As IEnumerable(Of String))
         Dim ep As New clsParseGame
         ep.newHand(casino)
-        Do While i < lines.Length AndAlso lines(i) <> ""
-            ep.parse(lines(i))
-            i += 1
-        Loop
+        For Each line As String In lines
+            ep.parse(line)
+        Next
         ep.endHand()
     End Sub
 
@@ -56,6 +59,12 @@ Public Class ParserTests
         Assert.Equal(2, f_numOfWinners)
         Assert.Equal(1, f_highestPotNumberWonFrom)
         Assert.True(f_seatIsPlaying(1) And f_seatIsPlaying(2) And f_seatIsPlaying(3))
+
+        ' Omaha high alone, and high-low.
+        parseLines(casinos.partypoker, {"***** Hand History for Game 1003 *****", "PL OmahaHi Blinds $1/$2 - Monday, February 10, 06:30:00 EDT 2003"})
+        Assert.Equal(gameTypes.Omaha, f_gameType)
+        parseLines(casinos.partypoker, {"***** Hand History for Game 1004 *****", "PL OmahaHiLo Blinds $1/$2 - Monday, February 10, 06:40:00 EDT 2003"})
+        Assert.Equal(gameTypes.OmahaHiLow, f_gameType)
     End Sub
 
     <Fact>
@@ -75,6 +84,12 @@ Public Class ParserTests
                      "folds Alice|uncalledBetsReturned Bob 2000|wins Bob 7400", actionList())
         Assert.Equal(-1, f_seatCard1(1))
         Assert.Equal(12, f_seatCard1(2))
+
+        ' The limit written out, and a table name in curly quotes.
+        parseLines(casinos.interpoker, {"Game #5003: Hold'em No Limit - 2008/10/13 - 15:19:38 (CET)", "TABLE " & ChrW(&H2018) & "Reporters" & ChrW(&H2019) & " 4-max Seat #2 is the button"})
+        Assert.Equal({"NL", "Reporters", "2"}, {f_limit, f_tableName, CStr(f_buttonPos)})
+        parseLines(casinos.interpoker, {"Game #5004: Omaha Pot Limit, $0.25/$0.50 - 2007/06/20 - 14:07:15"})
+        Assert.Equal("PL", f_limit)
 
         parseHand("interpoker.txt", casinos.interpoker, "Game #5002")
         Assert.Equal(100, f_ante)
