@@ -465,7 +465,7 @@ nextObj:
         Public ylast As Integer
     End Class
 
-    Private mvartotalTime As Integer = 100
+    Private mvartotalTime As Integer
     Private mvarnumofSteps As Integer = 10
     Private ani As New Collection
 
