@@ -27,16 +27,24 @@ Public Module Program
     Public Sub onUi(ByVal action As Action)
         If uiControl Is Nothing Then
             Dim ready As New Threading.ManualResetEvent(False)
+            Dim startFailure As Exception = Nothing
+            ' A thread that cannot open the display ends at once, and the test fails with its cause.
             Dim ui As New Threading.Thread(Sub()
-                                               uiControl = New Control
-                                               uiControl.CreateControl()
+                                               Try
+                                                   Dim c As New Control
+                                                   c.CreateControl()
+                                                   uiControl = c
+                                               Catch ex As Exception
+                                                   startFailure = ex
+                                               End Try
                                                ready.Set()
-                                               Application.Run()
+                                               If startFailure Is Nothing Then Application.Run()
                                            End Sub)
             ui.IsBackground = True
             ui.SetApartmentState(Threading.ApartmentState.STA)
             ui.Start()
             ready.WaitOne()
+            If startFailure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(startFailure).Throw()
         End If
         Dim failure As Exception = Nothing
         uiControl.Invoke(Sub()
