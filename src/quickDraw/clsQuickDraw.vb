@@ -420,9 +420,7 @@ nextObj:
             height_ = y1 - y2 + height
         End If
 
-        Dim rt As New Drawing.Rectangle(x1_, y1_, width_, height_)
-
-        Return rt
+        Return New Drawing.Rectangle(x1_, y1_, width_, height_)
     End Function
 
     Public Sub newGroup(ByVal layer As Integer, Optional ByVal objType As Integer = -1)
@@ -444,16 +442,12 @@ nextObj:
     ''' own bitmap.
     ''' </summary>
     Public Function groupFinished() As Integer
-        Dim handle As Integer
-        Dim bmp As Drawing.Bitmap
-        bmp = bmpBuilder.groupFinished()
-        handle = newObject(bmp, groupLayer, groupType)
-        Return handle
+        Return newObject(bmpBuilder.groupFinished(), groupLayer, groupType)
     End Function
 
     '---------------------------------------Animation--------------------------------------
     Protected Class aniData
-        Public objlist As String
+        Public objectKey As String
         Public xstep As Integer
         Public ystep As Integer
         Public xpos As Integer
@@ -497,7 +491,7 @@ nextObj:
             ' The stored target includes the offset, so it is in drawn coordinates like x and y.
             .xtarget = xTarget + objects.Item(key).xOffset
             .ytarget = yTarget + objects.Item(key).yOffset
-            .objlist = key
+            .objectKey = key
         End With
 
         ' An object already at its target is not queued. A move shorter than one pixel a step is
@@ -521,7 +515,7 @@ nextObj:
             .ypos = objects.Item(key).y
             .xtarget = ani.Item(ani.Count).xtarget + .xpos - ani.Item(ani.Count).xpos
             .ytarget = ani.Item(ani.Count).ytarget + .ypos - ani.Item(ani.Count).ypos
-            .objlist = key
+            .objectKey = key
         End With
         ani.Add(lAni)
     End Sub
@@ -536,7 +530,7 @@ nextObj:
         For i = 1 To ani.Count
             ' Hiding the movers and rebuilding the whole stage leaves bmpStage as a backdrop
             ' without them. Each frame is then composed on bmpAniStage from that backdrop.
-            objects.Item(ani.Item(i).objlist).visible = False
+            objects.Item(ani.Item(i).objectKey).visible = False
         Next
         objRect = New Drawing.Rectangle(0, 0, bmpStage.Width, bmpStage.Height)
         backgroundTostage(objRect)
@@ -561,7 +555,7 @@ nextObj:
 
             'Get total area of the moving object in moveRect
             For i = 1 To ani.Count
-                key = ani.Item(i).objlist
+                key = ani.Item(i).objectKey
                 ' The swept rectangle covers both the last and the new position, so copying the
                 ' static backdrop over it erases the previous frame. All movers are erased before
                 ' any is drawn, so one mover never wipes out another.
@@ -571,13 +565,13 @@ nextObj:
 
             'Place moving objects
             For i = 1 To ani.Count
-                key = ani.Item(i).objlist
+                key = ani.Item(i).objectKey
                 With objects.Item(key)
                     graphicAniStage.DrawImage(.objGraphics, New Drawing.Rectangle(ani.Item(i).xpos, ani.Item(i).ypos, .xSize, objects.Item(key).ySize), 0, 0, .xSize, .ySize, Drawing.GraphicsUnit.Pixel)
                 End With
             Next
             For i = 1 To ani.Count
-                key = ani.Item(i).objlist
+                key = ani.Item(i).objectKey
                 moveRect = getRectangle(ani.Item(i).xlast, ani.Item(i).ylast, ani.Item(i).xpos, ani.Item(i).ypos, objects.Item(key).xSize, objects.Item(key).ySize)
                 ' Frames go straight to the control and bypass freeze, so they show even inside a
                 ' freeze. Until the final redraw, movers appear above all static objects whatever
@@ -591,7 +585,7 @@ nextObj:
         ' per object.
         freeze()
         For i = 1 To ani.Count
-            key = ani.Item(i).objlist
+            key = ani.Item(i).objectKey
             objects.Item(key).visible = True
             Me.objectPos(key) = New Drawing.Point(ani.Item(i).xtarget - objects.Item(key).xOffset, ani.Item(i).ytarget - objects.Item(key).yOffset)
         Next
@@ -616,31 +610,31 @@ nextObj:
     Public Function saveScreen() As Integer
         Dim key As String
         Dim nObject As objectData
-        Dim tmpList As objectData
-        Dim lCollection_ As New Collection
+        Dim copy As objectData
+        Dim screen As New Collection
 
         ' The object records are copied but the bitmaps are shared. Keys are kept, so handles stay
         ' valid after a restore.
         For Each nObject In objects
-            tmpList = New objectData
-            tmpList.objGraphics = nObject.objGraphics
-            tmpList.layer = nObject.layer
-            tmpList.xSet = nObject.xSet
-            tmpList.ySet = nObject.ySet
-            tmpList.xOffset = nObject.xOffset
-            tmpList.yOffset = nObject.yOffset
-            tmpList.x = nObject.x
-            tmpList.y = nObject.y
-            tmpList.xSize = nObject.xSize
-            tmpList.ySize = nObject.ySize
-            tmpList.visible = nObject.visible
-            tmpList.objType = nObject.objType
-            tmpList.key = nObject.key
+            copy = New objectData
+            copy.objGraphics = nObject.objGraphics
+            copy.layer = nObject.layer
+            copy.xSet = nObject.xSet
+            copy.ySet = nObject.ySet
+            copy.xOffset = nObject.xOffset
+            copy.yOffset = nObject.yOffset
+            copy.x = nObject.x
+            copy.y = nObject.y
+            copy.xSize = nObject.xSize
+            copy.ySize = nObject.ySize
+            copy.visible = nObject.visible
+            copy.objType = nObject.objType
+            copy.key = nObject.key
 
             key = CStr(nObject.key)
-            lCollection_.Add(tmpList, key)
+            screen.Add(copy, key)
         Next
-        savedScreens.Add(lCollection_)
+        savedScreens.Add(screen)
 
         ' Screen numbers start at 1.
         Return savedScreens.Count
@@ -649,7 +643,7 @@ nextObj:
     Public Function showSavedScreen(ByVal screenNum As Integer) As Boolean
         Dim key As String
         Dim nObject As objectData
-        Dim tmpList As objectData
+        Dim copy As objectData
 
         ' Out of range leaves the current screen unchanged.
         If screenNum < 1 Or screenNum > savedScreens.Count Then Return False
@@ -658,23 +652,23 @@ nextObj:
         ' Copying again means later changes never alter the saved screen. Objects not in it are
         ' dropped.
         For Each nObject In savedScreens.Item(screenNum)
-            tmpList = New objectData
-            tmpList.objGraphics = nObject.objGraphics
-            tmpList.layer = nObject.layer
-            tmpList.xSet = nObject.xSet
-            tmpList.ySet = nObject.ySet
-            tmpList.xOffset = nObject.xOffset
-            tmpList.yOffset = nObject.yOffset
-            tmpList.x = nObject.x
-            tmpList.y = nObject.y
-            tmpList.xSize = nObject.xSize
-            tmpList.ySize = nObject.ySize
-            tmpList.visible = nObject.visible
-            tmpList.objType = nObject.objType
-            tmpList.key = nObject.key
+            copy = New objectData
+            copy.objGraphics = nObject.objGraphics
+            copy.layer = nObject.layer
+            copy.xSet = nObject.xSet
+            copy.ySet = nObject.ySet
+            copy.xOffset = nObject.xOffset
+            copy.yOffset = nObject.yOffset
+            copy.x = nObject.x
+            copy.y = nObject.y
+            copy.xSize = nObject.xSize
+            copy.ySize = nObject.ySize
+            copy.visible = nObject.visible
+            copy.objType = nObject.objType
+            copy.key = nObject.key
 
-            key = CStr(tmpList.key)
-            objects.Add(tmpList, key)
+            key = CStr(copy.key)
+            objects.Add(copy, key)
         Next
         redrawArea(0, 0, bmpStage.Width, bmpStage.Height)
         Return True
