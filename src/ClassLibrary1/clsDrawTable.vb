@@ -73,7 +73,7 @@ Public Class clsDrawTable
     Private panelHeader As Panel
     Private txtHeader As Label
 
-    Private txtCasinNameHandle As Int32 = -1
+    Private txtCasinoNameHandle As Int32 = -1
 
 
     Private currentSite As Int32 = 0
@@ -209,7 +209,7 @@ Public Class clsDrawTable
         chipWidth = chipBMPs(0).Width
 
         ' Each of the three labels is 14 px high, so they start at y 1, 15 and 29.
-        Static ih = 15 - 1
+        Const labelHeight As Integer = 14
         'NameBoxinit
         For i = 0 To 11
             panelNameBox(i) = New Panel
@@ -234,27 +234,27 @@ Public Class clsDrawTable
             txtPlayerName(i).Location = New Size(0, 1)
             txtPlayerName(i).TextAlign = ContentAlignment.TopCenter
             txtPlayerName(i).AutoSize = False
-            txtPlayerName(i).Size = New Size(100, ih)
+            txtPlayerName(i).Size = New Size(100, labelHeight)
             txtPlayerName(i).BackColor = Color.Transparent
             txtPlayerName(i).ForeColor = Color.White
             txtPlayerName(i).Visible = True
 
             txtPlayerMoney(i).Text = ""
             txtPlayerMoney(i).Font = New Font("Microsoft Sans Serif", 8.25!, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-            txtPlayerMoney(i).Location = New Size(0, 1 + ih)
+            txtPlayerMoney(i).Location = New Size(0, 1 + labelHeight)
             txtPlayerMoney(i).TextAlign = ContentAlignment.TopCenter
             txtPlayerMoney(i).AutoSize = False
-            txtPlayerMoney(i).Size = New Size(100, ih)
+            txtPlayerMoney(i).Size = New Size(100, labelHeight)
             txtPlayerMoney(i).BackColor = Color.Transparent
             txtPlayerMoney(i).ForeColor = Color.Gold
             txtPlayerMoney(i).Visible = True
 
             txtPlayerAction(i).Text = ""
             txtPlayerAction(i).Font = New Font("Microsoft Sans Serif", 8.25!, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-            txtPlayerAction(i).Location = New Size(0, 1 + (ih * 2))
+            txtPlayerAction(i).Location = New Size(0, 1 + (labelHeight * 2))
             txtPlayerAction(i).TextAlign = ContentAlignment.TopCenter
             txtPlayerAction(i).AutoSize = False
-            txtPlayerAction(i).Size = New Size(100, ih)
+            txtPlayerAction(i).Size = New Size(100, labelHeight)
             txtPlayerAction(i).BackColor = Color.Transparent
             txtPlayerAction(i).ForeColor = Color.White
             txtPlayerAction(i).Visible = True
@@ -313,7 +313,7 @@ Public Class clsDrawTable
 
         Dim p As Int32
 
-        ' cardNum -1, -2 and -3 select the small back, the big back and the mystery card. 0..77
+        ' cardNum CARD_SMALL_BACK, CARD_BIG_BACK and CARD_MYSTERY select those images. 0..77
         ' are sheet indexes.
         p = draw.newObject(getCardImage(cardNum), 1, CARD_TYPE)
         draw.objectPos(p) = New Point(xpos, ypos)
@@ -348,11 +348,11 @@ Public Class clsDrawTable
     Private Function getCardImage(ByVal cardNum As Integer, _
                                   Optional ByVal dark As Boolean = False) As Bitmap
         '-1 = small back
-        If cardNum = -1 Then
+        If cardNum = CARD_SMALL_BACK Then
             Return cardSmallBack
-        ElseIf cardNum = -2 Then
+        ElseIf cardNum = CARD_BIG_BACK Then
             Return cardBigBack
-        ElseIf cardNum = -3 Then
+        ElseIf cardNum = CARD_MYSTERY Then
             Return cardMystery
         End If
 
@@ -430,19 +430,19 @@ Public Class clsDrawTable
         Dim newImage As Bitmap
         Dim gr As Graphics
 
-        If site = 2 Then
+        If site = casinos.interpoker Then
             text = "Cryptologic"
-        ElseIf site = 1 Then
+        ElseIf site = casinos.partypoker Then
             text = "PartyGaming"
-        ElseIf site = 5 Then
+        ElseIf site = casinos.pokerstars Then
             text = "PokerStars"
-        ElseIf site = 4 Then
+        ElseIf site = casinos.svenskaspel Then
             text = "Svenska Spel"
-        ElseIf site = 3 Then
+        ElseIf site = casinos.b2b Then
             text = "B2B"
-        ElseIf site = 6 Then
+        ElseIf site = casinos.prima Then
             text = "Microgaming (Prima)"
-        ElseIf site = 7 Then
+        ElseIf site = casinos.fulltilt Then
             text = "Full Tilt Poker"
         Else
             ' Unknown site numbers leave the label as it was.
@@ -462,17 +462,17 @@ Public Class clsDrawTable
 
         ' The label object is created once at (10, 5), from a copy of the image. Later calls only
         ' swap its image; the replaced one is drawn by no saved screen, since newGame clears them.
-        If txtCasinNameHandle < 0 Then
-            txtCasinNameHandle = draw.newObject(newImage, 1, -1)
+        If txtCasinoNameHandle < 0 Then
+            txtCasinoNameHandle = draw.newObject(newImage, 1, -1)
             newImage.Dispose()
-            draw.objectPos(txtCasinNameHandle) = New Point(10, 5)
+            draw.objectPos(txtCasinoNameHandle) = New Point(10, 5)
         Else
-            Dim oldImage As Bitmap = draw.objectImage(txtCasinNameHandle)
-            draw.objectImage(txtCasinNameHandle) = newImage
+            Dim oldImage As Bitmap = draw.objectImage(txtCasinoNameHandle)
+            draw.objectImage(txtCasinoNameHandle) = newImage
             oldImage.Dispose()
         End If
 
-        draw.objectVisible(txtCasinNameHandle) = True
+        draw.objectVisible(txtCasinoNameHandle) = True
     End Sub
     ' *************************************** TableTypes ***************************************************
     Public Sub setTableTypeUnknown()
@@ -917,15 +917,15 @@ Public Class clsDrawTable
     End Function
 
     Public Function moneyToString(money As Int64, currencyUnit As String) As String
-        Dim ore As String
+        Dim cents As String
 
         ' money is in hundredths. Str adds a leading space for positive numbers, hence Trim.
         ' Example: 1730 with "$" gives "$17.30", and 1700 gives "$17".
         Dim res As String = currencyUnit & Trim(Str(Int(money / 100)))
         ' Pads the remainder to two digits, so 1705 gives "05" rather than "5".
-        ore = Right("00" & Trim(Str(money - (Int(money / 100) * 100))), 2)
-        If ore <> "00" Then
-            res = res & "." & ore
+        cents = Right("00" & Trim(Str(money - (Int(money / 100) * 100))), 2)
+        If cents <> "00" Then
+            res = res & "." & cents
 
         End If
 

@@ -92,17 +92,17 @@ Public Class cntlPokerTable
             drawTable.settings_nameboxplaying_backgroundcolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxplaying_namecolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxplaying_namecolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxplaying_namecolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxplaying_moneycolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxplaying_moneycolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxplaying_moneycolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxplaying_actioncolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxplaying_actioncolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxplaying_actioncolor = Value
         End Set
@@ -114,17 +114,17 @@ Public Class cntlPokerTable
             drawTable.settings_nameboxout_backgroundcolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxout_namecolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxout_namecolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxout_namecolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxout_moneycolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxout_moneycolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxout_moneycolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxout_actioncolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxout_actioncolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxout_actioncolor = Value
         End Set
@@ -136,17 +136,17 @@ Public Class cntlPokerTable
             drawTable.settings_nameboxacting_backgroundcolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxacting_namecolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxacting_namecolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxacting_namecolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxacting_moneycolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxacting_moneycolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxacting_moneycolor = Value
         End Set
     End Property
-    Public WriteOnly Property setings_nameboxacting_actioncolor() As System.Drawing.Color
+    Public WriteOnly Property settings_nameboxacting_actioncolor() As System.Drawing.Color
         Set(ByVal Value As System.Drawing.Color)
             drawTable.settings_nameboxacting_actioncolor = Value
         End Set
@@ -341,7 +341,7 @@ Public Class cntlPokerTable
         cg.players(9).button_x = 167 : cg.players(9).button_y = 143
         cg.players(10).button_x = 297 : cg.players(10).button_y = 123
 
-        ' Common card slots are 59 pixels apart on one row; dealCommoncard2 slides each new card
+        ' Common card slots are 59 pixels apart on one row; dealOneCommonCard slides each new card
         ' from the previous slot to the next.
         tablepos_commoncards_x(0) = 252 : tablepos_commoncards_y(0) = 190
         tablepos_commoncards_x(1) = 311 : tablepos_commoncards_y(1) = 190
@@ -533,23 +533,23 @@ Public Class cntlPokerTable
         d_smallBlind = smallBlind / 100
         d_bigBlind = bigBlind / 100
         txt = currencyUnit & d_smallBlind.ToString("0.##") & "/" & currencyUnit & d_bigBlind.ToString("0.##")
-        If gameType = 1 Then
+        If gameType = gameTypes.Omaha Then
             gameTypeTxt = "Omaha"
             numOfHandCards = 4
-        ElseIf gameType = 2 Then
+        ElseIf gameType = gameTypes.OmahaHiLow Then
             gameTypeTxt = "Omaha Hi/Low"
             numOfHandCards = 4
-        ElseIf gameType = 0 Then
+        ElseIf gameType = gameTypes.TexasHoldem Then
             gameTypeTxt = "Texas Hold'em"
             numOfHandCards = 2
-        ElseIf gameType = 3 Then
+        ElseIf gameType = gameTypes.SevenStud Then
             gameTypeTxt = "Seven Card Stud"
             numOfHandCards = 7
         Else
             ' An unknown game type falls back to Hold'em with 2 hand cards, so every hand-card
             ' loop still has a bound.
             gameTypeTxt = ""
-            gameType = 0
+            gameType = gameTypes.TexasHoldem
             numOfHandCards = 2                  'else it would be 0 if unknown game and that would lead to an error
         End If
 
@@ -797,14 +797,14 @@ Public Class cntlPokerTable
         ' the bets and clears action texts. In other games the first call deals the hole cards
         ' (one card at a time in Hold'em, to all players at once otherwise), and later calls
         ' collect the bets and deal one to three common cards.
-        If gameType = 3 Then                                            '7-card stud
+        If gameType = gameTypes.SevenStud Then                                            '7-card stud
             playersStacksToPot_unlessAllInScenario()
             removeActionTextsForPlayersInHand()             'action texts, Called etc should be removed when dealing
         ElseIf cg.numHandCardsOut = 0 Then                             'hand cards has never been dealt before
-            If gameType = 0 Then                                       'TH
+            If gameType = gameTypes.TexasHoldem Then                                       'TH
                 dealPlayerCardsSerial()
             Else                                                        'omaha
-                dealPlayerCardsParallell()
+                dealPlayerCardsParallel()
             End If
         Else                                                            'hand cards has been dealt before
             playersStacksToPot_unlessAllInScenario()
@@ -870,7 +870,7 @@ Public Class cntlPokerTable
         'Omaha = 4 cards each
         'Omaha 8/b  = 4 cards each
         '7-Stud = 3 cards first round, 1 card each other round
-        If gameType = 3 Then
+        If gameType = gameTypes.SevenStud Then
             ' In stud the first call deals slots 0..2 and each later call deals one more slot.
             If cg.numHandCardsOut = 0 Then
                 iNumOfHandCards = 3
@@ -886,8 +886,8 @@ Public Class cntlPokerTable
 
                 With cg.players(pidx)
                     If .isPlaying = True And .isStillPlaying = True Then
-                        ' The card is drawn at the dealer with -1 before its face is set.
-                        handle = drawTable.drawCard(-1, DEALER_X, DEALER_Y)
+                        ' The card is drawn at the dealer as CARD_SMALL_BACK before its face is set.
+                        handle = drawTable.drawCard(CARD_SMALL_BACK, DEALER_X, DEALER_Y)
                         .card_handles(cardIdx) = handle
                         drawTable.animateInit(50, 5)                                    'animate dealing: 50 Milliseconds, 5 pixels
                         drawTable.animateAddObject(handle, .smallCard_x + (cardIdx * SMALL_CARD_x_DIFF), .smallCard_y + (cardIdx * SMALL_CARD_Y_DIFF))
@@ -895,17 +895,17 @@ Public Class cntlPokerTable
 
                         ' Cards that are not turned stay where they landed next to smallCard_x/y.
                         ' In stud all cards are turned, and the down cards are masked below.
-                        If pidx = heroIdx Or setup_showOppCards Or gameType = 3 Then
+                        If pidx = heroIdx Or setup_showOppCards Or gameType = gameTypes.SevenStud Then
                             drawTable.freeze()
 
                             card = .cards(cardIdx)
-                            ' -2 is passed for an unknown card value, and also for a hidden stud
+                            ' CARD_BIG_BACK is passed for an unknown card value, and also for a hidden stud
                             ' card below.
-                            If card < 0 Then card = -2                          'Handle unknown hand card
+                            If card < 0 Then card = CARD_BIG_BACK               'Handle unknown hand card
                             ' Stud slots 0, 1 and 6 are the down cards. An opponent's down cards
-                            ' are shown as -2 unless showOppCards is on.
-                            If gameType = 3 And (cardIdx < 2 Or cardIdx = 6) And pidx <> heroIdx And setup_showOppCards = False Then         'then set hidden card
-                                card = -2
+                            ' are shown as CARD_BIG_BACK unless showOppCards is on.
+                            If gameType = gameTypes.SevenStud And (cardIdx < 2 Or cardIdx = 6) And pidx <> heroIdx And setup_showOppCards = False Then         'then set hidden card
+                                card = CARD_BIG_BACK
                             End If
                             drawTable.cardImage(handle, card)
 
@@ -925,7 +925,7 @@ Public Class cntlPokerTable
     End Sub
 
     'Same as above sub but each card is dealt to all players in parallell before the cards are turned
-    Private Sub dealPlayerCardsParallell()
+    Private Sub dealPlayerCardsParallel()
 
         ' Each card slot is animated to all players in one go. The cards are turned afterwards
         ' inside a single freeze, so they flip together.
@@ -962,7 +962,7 @@ Public Class cntlPokerTable
         'Omaha = 4 cards each
         'Omaha 8/b  = 4 cards each
         '7-Stud = 3 cards first round, 1 card each other round
-        If gameType = 3 Then
+        If gameType = gameTypes.SevenStud Then
             If cg.numHandCardsOut = 0 Then
                 iNumOfHandCards = 3
             Else
@@ -979,7 +979,7 @@ Public Class cntlPokerTable
             For pidx = 0 To 10
                 With cg.players(pidx)
                     If .isPlaying = True And .isStillPlaying = True Then
-                        handle = drawTable.drawCard(-1, DEALER_X, DEALER_Y)
+                        handle = drawTable.drawCard(CARD_SMALL_BACK, DEALER_X, DEALER_Y)
                         .card_handles(cardIdx) = handle                     'Save the card handle in the players cards array
                         drawTable.animateAddObject(handle, .smallCard_x + (cardIdx * SMALL_CARD_x_DIFF), .smallCard_y + (cardIdx * SMALL_CARD_Y_DIFF))
                     End If
@@ -993,12 +993,12 @@ Public Class cntlPokerTable
                 With cg.players(pidx)
                     If .isPlaying = True And .isStillPlaying = True Then
 
-                        If pidx = heroIdx Or setup_showOppCards Or gameType = 3 Then
+                        If pidx = heroIdx Or setup_showOppCards Or gameType = gameTypes.SevenStud Then
 
                             card = .cards(cardIdx)
-                            If card < 0 Then card = -2                          'Handle unknown hand card
-                            If gameType = 3 And (cardIdx < 2 Or cardIdx = 6) And pidx <> heroIdx And setup_showOppCards = False Then         'then set hidden card
-                                card = -2
+                            If card < 0 Then card = CARD_BIG_BACK               'Handle unknown hand card
+                            If gameType = gameTypes.SevenStud And (cardIdx < 2 Or cardIdx = 6) And pidx <> heroIdx And setup_showOppCards = False Then         'then set hidden card
+                                card = CARD_BIG_BACK
                             End If
                             drawTable.cardImage(.card_handles(cardIdx), card)
 
@@ -1019,30 +1019,30 @@ Public Class cntlPokerTable
     End Sub
 
     Private Sub dealCommonCard(ByVal card1 As Integer)
-        dealCommoncard2(card1)
+        dealOneCommonCard(card1)
     End Sub
 
     Private Sub dealCommonCard(ByVal card1 As Integer, ByVal card2 As Integer)
-        dealCommoncard2(card1)
-        dealCommoncard2(card2)
+        dealOneCommonCard(card1)
+        dealOneCommonCard(card2)
     End Sub
 
     Private Sub dealCommonCard(ByVal card1 As Integer, ByVal card2 As Integer, ByVal card3 As Integer)
-        dealCommoncard2(card1)
-        dealCommoncard2(card2)
-        dealCommoncard2(card3)
+        dealOneCommonCard(card1)
+        dealOneCommonCard(card2)
+        dealOneCommonCard(card3)
     End Sub
 
 
     ''' <summary>
-    ''' Ignored once five common cards are out. A negative card is stored and drawn as -3.
+    ''' Ignored once five common cards are out. A negative card is stored and drawn as CARD_MYSTERY.
     ''' </summary>
-    Private Sub dealCommoncard2(ByVal card As Integer)
+    Private Sub dealOneCommonCard(ByVal card As Integer)
         Dim handle As Integer
 
         If cg.numCommonCardsOut >= 5 Then Exit Sub
 
-        If card < 0 Then card = -3            'unknown common card
+        If card < 0 Then card = CARD_MYSTERY  'unknown common card
 
         ' The first common card appears in its slot. Later cards start on the previous slot and
         ' slide one slot to the right.
@@ -1268,7 +1268,7 @@ Public Class cntlPokerTable
     ''' </summary>
     Public Sub playerCall(ByVal name As String, Optional ByVal money As Long = -1)
         Dim pidx As Integer         'player's index
-        Dim pi As Integer
+        Dim stackIdx As Integer
         Dim maxBet As Long
 
         pidx = nameToIdx(name)
@@ -1284,9 +1284,9 @@ Public Class cntlPokerTable
         Else
             'money amount isn't known, find highest bet on the table and put that money on the table
             maxBet = -1
-            For pi = 0 To 10                        'find max bet on the table
-                If cg.playerStacks(pi).amount > maxBet Then
-                    maxBet = cg.playerStacks(pi).amount
+            For stackIdx = 0 To 10                        'find max bet on the table
+                If cg.playerStacks(stackIdx).amount > maxBet Then
+                    maxBet = cg.playerStacks(stackIdx).amount
                 End If
             Next
             If maxBet = -1 Then Exit Sub
@@ -1625,7 +1625,7 @@ Public Class cntlPokerTable
         If cg.numCommonCardsOut < 5 Then Exit Sub
 
         'Texas holdem only: raise the cards that make the best hand
-        If gameType = 0 Then
+        If gameType = gameTypes.TexasHoldem Then
             If cg.numCommonCardsOut < 5 Then Exit Sub
             For i = 0 To 4
                 If cg.commonCards(i) < 0 Or cg.commonCards(i) > 51 Then Exit Sub
@@ -1694,7 +1694,7 @@ Public Class cntlPokerTable
                 If .players(pIdx).card_handles(cardIdx) >= 0 Then
 
                     'turn the card and put it on top of the first card
-                    drawTable.cardImage(.players(pIdx).card_handles(cardIdx), (-1))
+                    drawTable.cardImage(.players(pIdx).card_handles(cardIdx), CARD_SMALL_BACK)
                     playerCardPos_x = p.X + (cardIdx * SMALL_CARD_x_DIFF)
                     playerCardPos_y = p.Y + (cardIdx * SMALL_CARD_Y_DIFF)
                     drawTable.cardPos(.players(pIdx).card_handles(cardIdx), playerCardPos_x, playerCardPos_y)
@@ -1876,7 +1876,7 @@ Public Class cntlPokerTable
         Dim moneySummary As Integer     'in cents
         Dim addIdx As Integer
         Dim allInIdx As Integer
-        Dim addImportance As Long
+        Dim levelAmount As Long
         Dim addPlayerIdx As Integer
         Dim pIdx As Integer             'player idx
         Dim playerDrawn As Boolean
@@ -1938,9 +1938,9 @@ Public Class cntlPokerTable
                     For pIdx = 0 To addIdx - 1
                         If allInMoney(pIdx) > allInMoney(pIdx + 1) Then
                             'swap values
-                            addImportance = allInMoney(pIdx)
+                            levelAmount = allInMoney(pIdx)
                             allInMoney(pIdx) = allInMoney(pIdx + 1)
-                            allInMoney(pIdx + 1) = addImportance
+                            allInMoney(pIdx + 1) = levelAmount
                             addPlayerIdx = allInSeat(pIdx)
                             allInSeat(pIdx) = allInSeat(pIdx + 1)
                             allInSeat(pIdx + 1) = addPlayerIdx
@@ -1967,16 +1967,16 @@ Public Class cntlPokerTable
                     ' The level height is the difference to the previous all-in amount, since the
                     ' earlier levels have already been taken off every stack. With all-ins of 100
                     ' and 300, the second level takes 200 from each stack.
-                    addImportance = allInMoney(allInIdx)
+                    levelAmount = allInMoney(allInIdx)
                     If allInIdx > 0 Then
-                        addImportance = addImportance - allInMoney(allInIdx - 1)
+                        levelAmount = levelAmount - allInMoney(allInIdx - 1)
                     End If
 
                     For pIdx = 0 To 10
                         If cg.playerStacks(pIdx).amount > 0 Then                                 'place money in pot if any
-                            If cg.playerStacks(pIdx).amount > addImportance Then                'only the all in part goes to this pot
-                                moneySummary = moneySummary + addImportance
-                                cg.playerStacks(pIdx).amount = cg.playerStacks(pIdx).amount - addImportance
+                            If cg.playerStacks(pIdx).amount > levelAmount Then                  'only the all in part goes to this pot
+                                moneySummary = moneySummary + levelAmount
+                                cg.playerStacks(pIdx).amount = cg.playerStacks(pIdx).amount - levelAmount
                             Else                                                                'the whole stack goes to this pot
                                 moneySummary = moneySummary + cg.playerStacks(pIdx).amount
                                 cg.playerStacks(pIdx).amount = 0
@@ -1989,10 +1989,10 @@ Public Class cntlPokerTable
 
                     If cg.currentPotNumber = 0 Then
                         cg.tablepots(cg.currentPotNumber).x = MAIN_POT_X
-                        cg.tablepots(cg.currentPotNumber).y = 297
+                        cg.tablepots(cg.currentPotNumber).y = MAIN_POT_Y
                     ElseIf cg.currentPotNumber = 1 Then
                         cg.tablepots(cg.currentPotNumber).x = SIDEPOT1_X
-                        cg.tablepots(cg.currentPotNumber).y = 297
+                        cg.tablepots(cg.currentPotNumber).y = SIDEPOT1_Y
                     Else
                         ' Pots from the third on have no fixed place and are parked at the stack
                         ' position of the all-in player who closed them.
@@ -2100,7 +2100,7 @@ Public Class cntlPokerTable
     ''' centre; the pot before it is. Once someone has won, the number is taken as it is, because
     ''' playerWin has already stepped back past an empty pot.
     ''' </summary>
-    Private Function isStackCurrentStack(ByVal potNumber As Object) As Boolean
+    Private Function isStackCurrentStack(ByVal potNumber As Integer) As Boolean
         Dim currStack As Integer
 
         currStack = cg.currentPotNumber
@@ -2192,8 +2192,8 @@ Public Class cntlPokerTable
         Next
         cg.currentPotNumber = 2
 
-        cg.tablepots(0).x = MAIN_POT_X : cg.tablepots(0).y = 297
-        cg.tablepots(1).x = SIDEPOT1_X : cg.tablepots(1).y = 297
+        cg.tablepots(0).x = MAIN_POT_X : cg.tablepots(0).y = MAIN_POT_Y
+        cg.tablepots(1).x = SIDEPOT1_X : cg.tablepots(1).y = SIDEPOT1_Y
         For idx = 0 To 2
             cg.tablepots(idx).amount = 4567600 + idx
         Next

@@ -159,39 +159,39 @@ Partial Public Class frmMain
                         pokerTable.settings_nameboxplaying_backgroundcolor = stringToColor(fileline)
                     Case "<nameboxplaying_namecolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxplaying_namecolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxplaying_namecolor = stringToColor(fileline)
                     Case "<nameboxplaying_moneycolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxplaying_moneycolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxplaying_moneycolor = stringToColor(fileline)
                     Case "<nameboxplaying_actioncolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxplaying_actioncolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxplaying_actioncolor = stringToColor(fileline)
 
                     Case "<nameboxout_backgroundcolor>"
                         fileline = Trim(MyReader.ReadLine)
                         pokerTable.settings_nameboxout_backgroundcolor = stringToColor(fileline)
                     Case "<nameboxout_namecolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxout_namecolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxout_namecolor = stringToColor(fileline)
                     Case "<nameboxout_moneycolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxout_moneycolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxout_moneycolor = stringToColor(fileline)
                     Case "<nameboxout_actioncolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxout_actioncolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxout_actioncolor = stringToColor(fileline)
 
                     Case "<nameboxacting_backgroundcolor>"
                         fileline = Trim(MyReader.ReadLine)
                         pokerTable.settings_nameboxacting_backgroundcolor = stringToColor(fileline)
                     Case "<nameboxacting_namecolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxacting_namecolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxacting_namecolor = stringToColor(fileline)
                     Case "<nameboxacting_moneycolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxacting_moneycolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxacting_moneycolor = stringToColor(fileline)
                     Case "<nameboxacting_actioncolor>"
                         fileline = Trim(MyReader.ReadLine)
-                        pokerTable.setings_nameboxacting_actioncolor = stringToColor(fileline)
+                        pokerTable.settings_nameboxacting_actioncolor = stringToColor(fileline)
 
                 End Select
             Loop
