@@ -46,11 +46,10 @@ L0:     Return False
         cryptStream.Write(input, 0, input.Length)
         cryptStream.FlushFinalBlock()
 
-        Const Z As Integer = 0
-        memStream.Position = Z
+        memStream.Position = 0
 
         Dim Result(CInt(memStream.Length - 1)) As Byte
-        memStream.Read(Result, Z, Result.Length)
+        memStream.Read(Result, 0, Result.Length)
 
         memStream.Close()
         cryptStream.Close()

@@ -512,17 +512,17 @@ textFile:
     Dim findPos As Integer
     Dim lastLine As Integer        ' the last line number reported from our search. Lines are not reported more than once
 
-    Public Sub searchStringString_init(ByVal findString As String)
+    Public Sub searchString_init(ByVal findString As String)
         findThis = findString
         findPos = -1
         lastLine = -1
     End Sub
 
-    ' call searchStringString_init once followed by multiple calls of this routine in order to find all the occurences
+    ' call searchString_init once followed by multiple calls of this routine in order to find all the occurences
     ' of findString. It returns the next line number where findString occurs. It is located at the start of that line.
     ' It returns -1 when there are no more occurrences of findString.
 
-    Public Function searchStringString_getNext() As Integer
+    Public Function searchString_getNext() As Integer
         Dim thisLine As Integer
         Do
             ' NoHighlight leaves the user's selection alone. findPos starts at -1, so the first

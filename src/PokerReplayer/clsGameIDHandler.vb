@@ -52,9 +52,9 @@ Public Class clsGameIDHandler
         games_casino.Clear()
 
         ' Find all "Game ID" lines of known casinos
-        frmMain.hh.searchStringString_init("game")
+        frmMain.hh.searchString_init("game")
         Do
-            i = frmMain.hh.searchStringString_getNext()
+            i = frmMain.hh.searchString_getNext()
             If i < 0 Then
                 Exit Do
             End If
@@ -70,9 +70,9 @@ Public Class clsGameIDHandler
         Loop
 
         ' Svenska Spel
-        frmMain.hh.searchStringString_init("bordet:")
+        frmMain.hh.searchString_init("bordet:")
         Do
-            i = frmMain.hh.searchStringString_getNext()
+            i = frmMain.hh.searchString_getNext()
             If i < 0 Then
                 Exit Do
             End If

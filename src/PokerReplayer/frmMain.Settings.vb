@@ -61,9 +61,9 @@ Partial Public Class frmMain
 
         Dim k As Integer, lastLine As Integer = -1
         Dim comments As Integer = 0
-        hh.searchStringString_init(">>>")
+        hh.searchString_init(">>>")
         Do
-            k = hh.searchStringString_getNext
+            k = hh.searchString_getNext
             If k < 0 Then Exit Do
             If k > lastLine Then
                 lastLine = k
