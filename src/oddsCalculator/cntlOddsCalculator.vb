@@ -35,8 +35,8 @@ Public Class cntlOddsCalculator
     ''' are the five board slots. frame_handle covers only the seat slots. Board slots stay active
     ''' at every table size because setTableSize resets only 0 to 21.
     ''' </summary>
-    Dim frame_x(26) As Object
-    Dim frame_y(26) As Object
+    Dim frame_x(26) As Integer
+    Dim frame_y(26) As Integer
     Dim frame_active(26) As Boolean        ' the frame_active is only utilized for the cards on the board
     Dim frame_cardHandle(26) As Integer
     Dim frame_handle(21) As Integer
@@ -56,8 +56,8 @@ Public Class cntlOddsCalculator
     Public ds_seatCard1(10) As Integer
     Public ds_seatCard2(10) As Integer
 
-    Private Sub cntOddsCalculator_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim x, y, w, d As Integer
+    Private Sub cntlOddsCalculator_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Dim x, d As Integer
 
         ' There are 22 owner drawn controls and 5 static images on the board.  The static images will be a frame showing the amount of the bet in figures, as well as a graphic of a pot of money.
         ' The first 22 controls consist of the player cards, and each player will have either a 2 card cardFrame or a Mystery card.  The index of these cards is based on player index * 2 + 0 or 1.  The card index is recorded in frame_card.
@@ -255,19 +255,19 @@ Public Class cntlOddsCalculator
                 card_1 = ds_seatCard1(player)
                 card_2 = ds_seatCard2(player)
                 ' An out-of-range seat card becomes MYSTERYCARD, whose pile image is never hidden.
-                If card_1 < 0 Or card_1 > 51 Then card_1 = 52
-                If card_2 < 0 Or card_2 > 51 Then card_2 = 52
+                If card_1 < 0 Or card_1 > 51 Then card_1 = MYSTERYCARD
+                If card_2 < 0 Or card_2 > 51 Then card_2 = MYSTERYCARD
                 Dim frame = seatToFrameIdx(player)
                 ' display the card for card 1.
                 frame_card(frame) = card_1
                 draw.objectImage(frame_cardHandle(frame)) = cardImages(card_1)
                 draw.objectVisible(frame_cardHandle(frame)) = True
-                If card_1 <> 52 Then draw.objectVisible(cardHandle(card_1)) = False
+                If card_1 <> MYSTERYCARD Then draw.objectVisible(cardHandle(card_1)) = False
                 ' display the card for card 2.
                 frame_card(frame + 1) = card_2
                 draw.objectImage(frame_cardHandle(frame + 1)) = cardImages(card_2)
                 draw.objectVisible(frame_cardHandle(frame + 1)) = True
-                If card_2 <> 52 Then draw.objectVisible(cardHandle(card_2)) = False
+                If card_2 <> MYSTERYCARD Then draw.objectVisible(cardHandle(card_2)) = False
             End If
         Next
         draw.release()
@@ -277,7 +277,7 @@ Public Class cntlOddsCalculator
     ''' <summary>
     ''' seat is a 1-based count over active seats only, not a chair position. At a 2-chair table the
     ''' active first slots are 6 and 14, so seat 1 gives 6 and seat 2 gives 14. With fewer active
-    ''' seats than requested, Nothing converts to 0 for an Integer.
+    ''' seats than requested, it gives 0.
     ''' </summary>
     Private Function seatToFrameIdx(ByVal seat As Integer) As Integer
         For x = 0 To 21 Step 2
@@ -286,7 +286,7 @@ Public Class cntlOddsCalculator
                 If seat = 0 Then Return x
             End If
         Next
-        Return Nothing
+        Return 0
     End Function
 
     Private Function loadImageTo32Bpp(ByVal path As String) As Bitmap
@@ -559,7 +559,7 @@ Public Class cntlOddsCalculator
         If frame_card(frame) = card Then Exit Sub
 
         If card <> MYSTERYCARD Then
-            placeCardInFrame2(frame, card, returnCards)
+            setFrameCard(frame, card, returnCards)
         Else    ' The card being placed is a Mystery card.
             ' We need to handle this differently.
             If frame < 22 Then
@@ -573,25 +573,25 @@ Public Class cntlOddsCalculator
                 If frame = f Then f = f + 1
                 ' f is now the frame of the other card
                 draw.freeze()
-                placeCardInFrame2(frame, card, returnCards)
+                setFrameCard(frame, card, returnCards)
                 ' Only an empty partner is filled, so a seat can hold one known card and one
                 ' mystery card.
                 If frame_card(f) = NOCARD Then
-                    placeCardInFrame2(f, card, returnCards)
+                    setFrameCard(f, card, returnCards)
                 End If
                 draw.release()
             Else
                 ' The input frame is not on the board.  Whatever the frame is, force the mystery card on it.
-                placeCardInFrame2(frame, card, returnCards)
+                setFrameCard(frame, card, returnCards)
             End If
 
         End If
     End Sub
 
-    Private Sub placeCardInFrame2(ByVal frame As Integer, ByVal card As Integer, ByVal returnCards As Boolean)
+    Private Sub setFrameCard(ByVal frame As Integer, ByVal card As Integer, ByVal returnCards As Boolean)
         ' When the replaced card is MYSTERYCARD, this only re-shows the pile's mystery card, which
         ' is already visible.
-        If returnCards And Not frame_card(frame) = -1 And Not frame_card(frame) = card Then
+        If returnCards And Not frame_card(frame) = NOCARD And Not frame_card(frame) = card Then
             draw.objectVisible(cardHandle(frame_card(frame))) = True
         End If
         frame_card(frame) = card
@@ -682,18 +682,18 @@ Public Class cntlOddsCalculator
         total = 52
 
         ' set player cards.
-        Dim x2 As Integer = 1
+        Dim player As Integer = 1
         ' Players are numbered from 1 in seat order, skipping disabled seats. The result loop
-        ' below must skip the same seats so that each x2 maps back to the right resultBox.
+        ' below must skip the same seats so that each player maps back to the right resultBox.
         For x = 0 To 10
-            Dim num1, num2 As String
+            Dim code1, code2 As String
             If bEnabled(x) Then
-                num1 = "" : num2 = ""
+                code1 = "" : code2 = ""
                 ' Mystery and empty slots are passed as empty strings.
-                If frame_card(x * 2) >= 0 And frame_card(x * 2) <= 51 Then num1 = cardNumToCode(frame_card(x * 2 + 0))
-                If frame_card(x * 2 + 1) >= 0 And frame_card(x * 2 + 1) <= 51 Then num2 = cardNumToCode(frame_card(x * 2 + 1))
-                odds.addPlayer(x2, num1, num2)
-                x2 = x2 + 1
+                If frame_card(x * 2) >= 0 And frame_card(x * 2) <= 51 Then code1 = cardNumToCode(frame_card(x * 2 + 0))
+                If frame_card(x * 2 + 1) >= 0 And frame_card(x * 2 + 1) <= 51 Then code2 = cardNumToCode(frame_card(x * 2 + 1))
+                odds.addPlayer(player, code1, code2)
+                player = player + 1
                 ' total starts at 52 and loses one for each known player, board and dead card.
                 ' unknownCount counts mystery player cards and open board slots. For example, ten
                 ' all-mystery seats give 20 + 5 = 25 unknowns, and 30 dead cards leave total at
@@ -734,10 +734,10 @@ Public Class cntlOddsCalculator
         End If
         odds.eval()
 
-        x2 = 1
+        player = 1
         For x = 0 To 10
             If bEnabled(x) Then
-                odds.getPlayerWins(x2, win, lose, tie, equity)
+                odds.getPlayerWins(player, win, lose, tie, equity)
                 ' This rounds to one decimal place of a percent. For example, 0.45678 gives
                 ' CInt(456.78) = 457, shown as 45.7. CInt rounds exact halves to even.
                 resultstring = "EQUITY: " & CInt(equity * 1000) / 10 & "%" & vbNewLine
@@ -748,7 +748,7 @@ Public Class cntlOddsCalculator
                 resultBox(x).BackColor = Color.Black
                 resultBox(x).ForeColor = Color.White
                 resultBox(x).Visible = True
-                x2 = x2 + 1
+                player = player + 1
             End If
         Next x
     End Sub
