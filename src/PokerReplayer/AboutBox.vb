@@ -1,4 +1,3 @@
-Imports ppClasses
 Imports System.Math
 
 

@@ -52,7 +52,7 @@ Public Class cntrlMyButton
             drawBut()
         End If
     End Sub
-    Public Sub UseDeafultImage()
+    Public Sub useDefaultImage()
         useDefault = True
         drawBut()
     End Sub

@@ -9,7 +9,7 @@ Partial Public Class frmMain
 
     Friend WithEvents menu_url16 As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents playTimer As New System.Windows.Forms.Timer
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         butDebug.Visible = False
         butDebugUnregister.Visible = False
@@ -29,7 +29,7 @@ Partial Public Class frmMain
         hh.formTitle = formTitle
         Me.Text = formTitle
 
-        SplitContainer1.SplitterDistance = CInt(HISTORY_WINDOW_DEFAULT_SIZE)
+        SplitContainer1.SplitterDistance = HISTORY_WINDOW_DEFAULT_SIZE
         Call readSettingsFile()
 
 
@@ -144,7 +144,7 @@ Partial Public Class frmMain
         My.Settings.soundOn = Me.menu_sound.Checked
         pokerTable.soundOn = Me.menu_sound.Checked
     End Sub
-    Private Sub menu_showHHWindow_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menu_showHHWindow.Click
+    Private Sub menu_showHHWindow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menu_showHHWindow.Click
 
         If Me.protectedFile Then Exit Sub
         Call HHWindowVisible(Me.menu_showHHWindow.Checked)
@@ -508,7 +508,7 @@ Partial Public Class frmMain
     ''' </summary>
     Sub setCmbSelectHandIndex(ByVal i As Integer)
         cmbSelectHand_IsSetByPrgm = True
-        Me.cmbSelectHand.SelectedIndex = CInt(i - 1)
+        Me.cmbSelectHand.SelectedIndex = i - 1
         cmbSelectHand_IsSetByPrgm = False
     End Sub
 
@@ -532,7 +532,7 @@ Partial Public Class frmMain
         playTimer.Enabled = True
     End Sub
     Sub stopPlay()
-        btPlay.UseDeafultImage()
+        btPlay.useDefaultImage()
         playTimer.Enabled = False
     End Sub
     Sub setSpeed(ByVal speed As Integer)
@@ -598,11 +598,11 @@ Partial Public Class frmMain
     End Sub
     Private Sub populate_LoadFromHHMenu()
 
-        Dim fsq As New clsFindCasinoPaths
+        Dim casinoPaths As New clsFindCasinoPaths
 
-        Call fsq.search()
+        Call casinoPaths.search()
 
-        Dim antal As Integer = fsq.myFolders_casinoNames.Count
+        Dim antal As Integer = casinoPaths.myFolders_casinoNames.Count
         If antal = 0 Then
             OpenFromCasinoFolderToolStripMenuItem.Enabled = False
             Exit Sub
@@ -616,21 +616,21 @@ Partial Public Class frmMain
 
         Dim i As Integer
         For i = 1 To antal 'from number1 to last of found paths
-            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(CInt(i - 1)).Visible = True
+            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(i - 1).Visible = True
             ' The casino name and path lists are read from index 1, while dropdown items are
             ' 0-based, so item i - 1 holds folder i.
-            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(CInt(i - 1)).Text = CStr(fsq.myFolders_casinoNames(i))
-            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(CInt(i - 1)).Tag = fsq.myFolders_paths(i)
+            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(i - 1).Text = CStr(casinoPaths.myFolders_casinoNames(i))
+            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(i - 1).Tag = casinoPaths.myFolders_paths(i)
         Next
         ' Items left over from the found folders are hidden rather than removed.
         For i = antal + 1 To maxAntalItems
-            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(CInt(i - 1)).Visible = False
+            OpenFromCasinoFolderToolStripMenuItem.DropDownItems(i - 1).Visible = False
         Next
     End Sub
     Sub messageWindowVisible(ByVal vis As Boolean) ' showing/hiding the log window and comments window
         messageWindowIsVisible = vis
         ' Each time a window is shown, the splitter returns to its default distance.
-        If vis Then SplitContainer1.SplitterDistance = CInt(HISTORY_WINDOW_DEFAULT_SIZE)
+        If vis Then SplitContainer1.SplitterDistance = HISTORY_WINDOW_DEFAULT_SIZE
         Call adjustWindows()
     End Sub
     Private Sub HHWindowVisible(ByVal vis As Boolean) ' showing/hiding the Hand History window
@@ -638,7 +638,7 @@ Partial Public Class frmMain
         If vis And protectedFile Then Exit Sub
         My.Settings.showHH = vis
         Call adjustWindows()
-        If vis Then SplitContainer1.SplitterDistance = CInt(HISTORY_WINDOW_DEFAULT_SIZE)
+        If vis Then SplitContainer1.SplitterDistance = HISTORY_WINDOW_DEFAULT_SIZE
 
     End Sub
     Private Sub adjustWindows()

@@ -7,7 +7,7 @@ Partial Public Class frmMain
     ''' </summary>
     Dim playStatus As Integer
     Dim gameID As New clsGameIDHandler
-    Dim ep As New clsParseGame
+    Dim gameParser As New clsParseGame
     ''' <summary>
     ''' Index of the last action performed, 0 before the first.
     ''' </summary>
@@ -25,14 +25,14 @@ Partial Public Class frmMain
         '-----------------------------------------------------------------
         hh.currLine = gameID.getLineNumStart()
         k = gameID.getLineNumEnd()
-        ep.newHand(gameID.currentCasino)
+        gameParser.newHand(gameID.currentCasino)
         While hh.currLine <= k
             currentLineNum = hh.currLine
-            ep.parse(hh.readNextLine())
+            gameParser.parse(hh.readNextLine())
         End While
 
         ' final adjustment of data, was settings etc.
-        ep.endHand()
+        gameParser.endHand()
 
         'check for og convertor bug-----------
         If f_gameType = gameTypes.unknown Then
@@ -116,7 +116,7 @@ Partial Public Class frmMain
 
 
     Private Sub doOneCommand()
-        Static flagPEV_playTimerWorking As Boolean = False
+        Static flagPlayTimerWorking As Boolean = False
         Dim pot As Integer  'will have value >0 if related to numbered pots
         Dim s As String
         Dim k As Integer
@@ -125,8 +125,8 @@ Partial Public Class frmMain
         ' This static flag stops a second tick from entering while one is still running, for
         ' example while a modal box is open. Nothing between here and the reset at the end may
         ' leave the method early, or the flag stays set and every later tick returns at once.
-        If flagPEV_playTimerWorking = True Then Exit Sub
-        flagPEV_playTimerWorking = True
+        If flagPlayTimerWorking = True Then Exit Sub
+        flagPlayTimerWorking = True
         ' Do action at playStatus
         '-------------------------
         'gameStatus possible values:
@@ -374,7 +374,7 @@ Partial Public Class frmMain
             End If
         End If
 
-        flagPEV_playTimerWorking = False
+        flagPlayTimerWorking = False
     End Sub
 
 

@@ -11,52 +11,52 @@ Partial Public Class frmMain
     Public Function getPrpFileData() As Object
         Dim s As String
         Dim lineNum_end As Integer
-        Dim the_object As String = ""
+        Dim prpData As String = ""
         findGames()
         '-- fill in the first lines about the game
         hh.currLine = gameID.getLineNumStart
         lineNum_end = gameID.getLineNumEnd
-        ep.newHand(gameID.currentCasino)
+        gameParser.newHand(gameID.currentCasino)
 
         Do While hh.currLine <= lineNum_end
             currentLineNum = hh.currLine
             s = hh.readNextLine
-            ep.parse(s)
+            gameParser.parse(s)
         Loop
-        ep.endHand()
+        gameParser.endHand()
 
         If f_gameType = gameTypes.unknown Then
-            the_object = "type=unknown"
-            Return the_object
+            prpData = "type=unknown"
+            Return prpData
         End If
 
         If f_gameType = gameTypes.Omaha Then
-            the_object = "type=omaha"
+            prpData = "type=omaha"
         ElseIf f_gameType = gameTypes.OmahaHiLow Then
-            the_object = "type=omaha h/l"
+            prpData = "type=omaha h/l"
         ElseIf f_gameType = gameTypes.SevenStud Then
-            the_object = "type=7stud"
+            prpData = "type=7stud"
         ElseIf f_gameType = gameTypes.TexasHoldem Then
-            the_object = "type=texasholdem"
+            prpData = "type=texasholdem"
         End If
 
-        the_object = the_object & vbCrLf & "limit=" & f_limit
-        the_object = the_object & vbCrLf & "smallblind=" & valueToMoney_NoCurrencySymbol(f_smallBlind)
-        the_object = the_object & vbCrLf & "bigblind=" & valueToMoney_NoCurrencySymbol(f_bigBlind)
+        prpData = prpData & vbCrLf & "limit=" & f_limit
+        prpData = prpData & vbCrLf & "smallblind=" & valueToMoney_NoCurrencySymbol(f_smallBlind)
+        prpData = prpData & vbCrLf & "bigblind=" & valueToMoney_NoCurrencySymbol(f_bigBlind)
         If f_currency = "$" Then
-            the_object = the_object & vbCrLf & "currency=usd"
+            prpData = prpData & vbCrLf & "currency=usd"
         ElseIf f_currency = "£" Then
-            the_object = the_object & vbCrLf & "currency=gbp"
+            prpData = prpData & vbCrLf & "currency=gbp"
         ElseIf f_currency = "€" Then
-            the_object = the_object & vbCrLf & "currency=eur"
+            prpData = prpData & vbCrLf & "currency=eur"
         Else
-            the_object = the_object & vbCrLf & "currency=none"
+            prpData = prpData & vbCrLf & "currency=none"
         End If
-        the_object = the_object & vbCrLf & "hands=" & Str(gameID.getNumOfGames)
+        prpData = prpData & vbCrLf & "hands=" & Str(gameID.getNumOfGames)
         If f_tableType = tableTypes.cashGame Then
-            the_object = the_object & vbCrLf & "tabletype=cashgame"
+            prpData = prpData & vbCrLf & "tabletype=cashgame"
         ElseIf f_tableType = tableTypes.Tournament Then
-            the_object = the_object & vbCrLf & "tabletype=tournament"
+            prpData = prpData & vbCrLf & "tabletype=tournament"
         End If
 
         Dim k As Integer, lastLine As Integer = -1
@@ -72,8 +72,8 @@ Partial Public Class frmMain
             End If
         Loop
 
-        the_object = the_object & vbCrLf & "numcomments=" & Str(comments)
-        Return the_object
+        prpData = prpData & vbCrLf & "numcomments=" & Str(comments)
+        Return prpData
     End Function
 
 

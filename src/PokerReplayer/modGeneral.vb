@@ -32,11 +32,11 @@ Module modGeneral
     ' holds no code and nothing from which one can be made.
     Private Const ACTIVATION_CODE_SHA256 As String = "8B26D72CC4999751737A8B9ED33E561150930AA6335A4D6D09B14B91B7F05BE0"
 
-    Private n1 As Integer = My.Application.Info.Version.Major
-    Private n2 As Integer = My.Application.Info.Version.Minor
-    Private n3 As Integer = My.Application.Info.Version.Build
-    Public versionShort As String = n1 & "." & n2
-    Public versionLong As String = versionShort & "." & n3
+    Private versionMajor As Integer = My.Application.Info.Version.Major
+    Private versionMinor As Integer = My.Application.Info.Version.Minor
+    Private versionBuild As Integer = My.Application.Info.Version.Build
+    Public versionShort As String = versionMajor & "." & versionMinor
+    Public versionLong As String = versionShort & "." & versionBuild
 
     Public imageFolderPath As String = appPath & "images" & IO.Path.DirectorySeparatorChar
     Public formTitle As String = "Poker Replayer " & versionShort
