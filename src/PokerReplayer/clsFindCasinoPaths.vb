@@ -8,7 +8,7 @@ Imports System.IO
 ''' </summary>
 Public Class clsFindCasinoPaths
 
-    Private prgmPath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles)
+    Private programFilesPath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles)
     Private myFolders_casinos As New Collection
     Public myFolders_paths As New Collection
     Public myFolders_casinoNames As New Collection
@@ -23,26 +23,26 @@ Public Class clsFindCasinoPaths
         myFolders_casinoNames.Clear()
 
         ' The order of checks sets the numbering: the first folder found for a room gets (1).
-        checkFF("PartyPoker", "\PartyGaming\PartyPoker\HandHistory\")
+        checkForFolder("PartyPoker", "\PartyGaming\PartyPoker\HandHistory\")
 
-        checkFF("PartyPoker", "\PartyPoker\HandHistory\")
+        checkForFolder("PartyPoker", "\PartyPoker\HandHistory\")
 
-        checkFF("EmpirePoker", "\EmpirePokerMaster\EmpirePoker\HandHistory\")
-        checkFF("EmpirePoker", "\EmpirePoker\HandHistory\")
+        checkForFolder("EmpirePoker", "\EmpirePokerMaster\EmpirePoker\HandHistory\")
+        checkForFolder("EmpirePoker", "\EmpirePoker\HandHistory\")
 
-        checkFF("Full Tilt Poker", "\Full Tilt Poker\HandHistory")
-        checkFF("Full Tilt Poker", "\FullTiltPoker\HandHistory")
+        checkForFolder("Full Tilt Poker", "\Full Tilt Poker\HandHistory")
+        checkForFolder("Full Tilt Poker", "\FullTiltPoker\HandHistory")
 
-        checkFF("PokerStars", "\PokerStars\HandHistory")
+        checkForFolder("PokerStars", "\PokerStars\HandHistory")
 
         checkDuplicates()
     End Sub
 
     ' Check For Folder
-    Private Sub checkFF(ByVal roomName As String, ByVal path As String)
+    Private Sub checkForFolder(ByVal roomName As String, ByVal path As String)
         ' GetFolderPath returns no trailing separator, so every relative path begins with a
         ' backslash.
-        path = prgmPath & path
+        path = programFilesPath & path
         If Not My.Computer.FileSystem.DirectoryExists(path) Then Return
         ' add it to the collection
         myFolders_casinos.Add(roomName)
@@ -56,24 +56,24 @@ Public Class clsFindCasinoPaths
         ' Collection is 1-based. Example: PartyPoker, PartyPoker, PokerStars gives PartyPoker(1),
         ' PartyPoker(2), PokerStars.
         For y = 1 To x Step 1
-            Dim gamename As String = myFolders_casinos(y)
+            Dim roomName As String = myFolders_casinos(y)
             Dim count As Integer = 0
             ' Earlier matches plus one give this entry's number.
             For z = 1 To (y - 1) Step 1
-                If (myFolders_casinos(z) = gamename) Then count = count + 1
+                If (myFolders_casinos(z) = roomName) Then count = count + 1
             Next
             If (count > 0) Then
-                myFolders_casinoNames.Add(gamename & "(" & CStr(count + 1) & ")")
+                myFolders_casinoNames.Add(roomName & "(" & CStr(count + 1) & ")")
             Else
                 count = 0
                 ' For a first occurrence, look ahead only to decide between the bare name and (1).
                 For z = (y + 1) To x Step 1
-                    If (myFolders_casinos(z) = gamename) Then count = count + 1
+                    If (myFolders_casinos(z) = roomName) Then count = count + 1
                 Next
                 If (count = 0) Then
-                    myFolders_casinoNames.Add(gamename)
+                    myFolders_casinoNames.Add(roomName)
                 Else
-                    myFolders_casinoNames.Add(gamename & "(1)")
+                    myFolders_casinoNames.Add(roomName & "(1)")
                 End If
             End If
         Next

@@ -79,7 +79,7 @@ Public Class clsGameIDHandler
             line = LCase(frmMain.hh.GetLine(i))
             gameID = isSvenskaSpel(line)
             If gameID >= 0 Then
-                addId(gameID, 4, i)
+                addId(gameID, casinos.svenskaspel1, i)
             End If
         Loop
 
@@ -164,14 +164,14 @@ Public Class clsGameIDHandler
         ' Party
         If Mid(dat & "!!!!!", 1, 5) = "*****" Then
             stringparser.line = Mid(dat, 6)
-            If stringparser.readWord() <> "hand" Then : Return 0 : End If
-            If stringparser.readWord() <> "history" Then : Return 0 : End If
-            If stringparser.readWord() <> "for" Then : Return 0 : End If
-            If stringparser.readWord() <> "game" Then : Return 0 : End If
+            If stringparser.readWord() <> "hand" Then Return 0
+            If stringparser.readWord() <> "history" Then Return 0
+            If stringparser.readWord() <> "for" Then Return 0
+            If stringparser.readWord() <> "game" Then Return 0
             gameID = stringparser.readLong()
-            If gameID < 0 Then : Return 0 : End If
+            If gameID < 0 Then Return 0
             ' Party casino
-            Return 1
+            Return casinos.partypoker
         End If
 
         ' Ideal
@@ -180,8 +180,8 @@ Public Class clsGameIDHandler
             If stringparser.readWord() = "game" Then
                 If stringparser.readWord() = "id" Then
                     gameID = stringparser.readLong()
-                    If gameID < 0 Then : Return 0 : End If
-                    Return 6
+                    If gameID < 0 Then Return 0
+                    Return casinos.prima
                 End If
             End If
         End If
@@ -190,51 +190,51 @@ Public Class clsGameIDHandler
         ' Pokerstars
         If Mid(dat & "!!!!!!!!!!!", 1, 10) = "pokerstars" Then
             stringparser.line = Mid(dat, 11)
-            If stringparser.readWord() <> "game" Then : Return 0 : End If
-            If stringparser.readWord() <> "#" Then : Return 0 : End If
+            If stringparser.readWord() <> "game" Then Return 0
+            If stringparser.readWord() <> "#" Then Return 0
             gameID = stringparser.readLong()
-            If gameID < 0 Then : Return 0 : End If
+            If gameID < 0 Then Return 0
             ' Pokerstars casino
-            Return 5
+            Return casinos.pokerstars
         End If
 
         ' Full Tilt
         If Mid(dat & "!!!!!!!!!!!", 1, 9) = "full tilt" Then
             ' The first 15 characters are skipped here, but only 13 in the "fulltilt" form below.
             stringparser.line = Mid(dat, 16)
-            If stringparser.readWord() <> "game" Then : Return 0 : End If
-            If stringparser.readWord() <> "#" Then : Return 0 : End If
-            gameID = CLng(stringparser.readLong().ToString)
-            If gameID < 0 Then : Return 0 : End If
+            If stringparser.readWord() <> "game" Then Return 0
+            If stringparser.readWord() <> "#" Then Return 0
+            gameID = stringparser.readLong()
+            If gameID < 0 Then Return 0
             ' Full Tilt casino
-            Return 7
+            Return casinos.fulltilt
         End If
 
         ' Full Tilt
         If Mid(dat & "!!!!!!!!!!!", 1, 8) = "fulltilt" Then
             stringparser.line = Mid(dat, 14)
-            If stringparser.readWord() <> "game" Then : Return 0 : End If
-            If stringparser.readWord() <> "#" Then : Return 0 : End If
-            gameID = CLng(stringparser.readLong().ToString)
-            If gameID < 0 Then : Return 0 : End If
+            If stringparser.readWord() <> "game" Then Return 0
+            If stringparser.readWord() <> "#" Then Return 0
+            gameID = stringparser.readLong()
+            If gameID < 0 Then Return 0
             ' Full Tilt casino
-            Return 7
+            Return casinos.fulltilt
         End If
 
 
 
         ' Generic "game #" line
-        If Mid(dat & "!!!!", 1, 4) <> "game" Then : Return 0 : End If
+        If Mid(dat & "!!!!", 1, 4) <> "game" Then Return 0
         stringparser.line = Mid(dat, 5)
-        If stringparser.readWord() <> "#" Then : Return 0 : End If
+        If stringparser.readWord() <> "#" Then Return 0
         gameID = stringparser.readLong()
-        If gameID < 0 Then : Return 0 : End If
+        If gameID < 0 Then Return 0
 
         ' Ignore extension (Party puts extension after a colon while Poker Room a long dash)
         Dim tmp As String
         tmp = stringparser.readNextChar()
-        If tmp = ":" Then : Return 2 : End If
-        If tmp = "-" Then : Return 3 : End If
+        If tmp = ":" Then Return casinos.interpoker
+        If tmp = "-" Then Return casinos.b2b
 
         ' Don't know. Return 0
         Return 0
@@ -245,12 +245,12 @@ Public Class clsGameIDHandler
 
 
         ' SvenskaSpel
-        If Mid(dat & "!!!!!", 1, 4) <> "hand" Then : Return -1 : End If
+        If Mid(dat & "!!!!!", 1, 4) <> "hand" Then Return -1
         stringparser.line = Mid(dat, 6)
-        If stringparser.readWord() <> "#" Then : Return -1 : End If
+        If stringparser.readWord() <> "#" Then Return -1
         Dim tmp As Long
         tmp = stringparser.readLong()
-        If tmp < 0 Then : Return -1 : End If
+        If tmp < 0 Then Return -1
         Return tmp
 
     End Function
@@ -260,7 +260,7 @@ Public Class clsGameIDHandler
         Dim idx As Integer
 
         idx = gameIDtoIdx(newGameID)
-        If idx < 1 Then : Exit Sub : End If
+        If idx < 1 Then Exit Sub
         vcurrentGameID = newGameID
 
         frmMain.setCmbSelectHandIndex(idx)
@@ -284,9 +284,9 @@ Public Class clsGameIDHandler
         Dim idx As Integer
 
         idx = gameIDtoIdx(vcurrentGameID)
-        If idx < 1 Then : Exit Sub : End If
+        If idx < 1 Then Exit Sub
         idx += 1
-        If idx > games_gameid.Count Then : Exit Sub : End If
+        If idx > games_gameid.Count Then Exit Sub
         setCurrentGameID(games_gameid.Item(idx))
 
     End Sub
@@ -298,7 +298,7 @@ Public Class clsGameIDHandler
         ' From the first hand this gives 0, and for an unknown ID it gives -2; both exit without
         ' change.
         idx = gameIDtoIdx(vcurrentGameID) - 1
-        If idx < 1 Then : Exit Sub : End If
+        If idx < 1 Then Exit Sub
         setCurrentGameID(games_gameid.Item(idx))
     End Sub
 
@@ -352,7 +352,7 @@ Public Class clsGameIDHandler
     Public Sub gotoFirstGame()
         ' This sets the field directly, so unlike setCurrentGameID it does not update the combo
         ' selection.
-        If games_gameid.Count = 0 Then : Exit Sub : End If
+        If games_gameid.Count = 0 Then Exit Sub
         vcurrentGameID = games_gameid.Item(1)
     End Sub
 

@@ -108,13 +108,13 @@ Public Class cntrlMySlider
         Dim closestDistance As Integer = 999999
         Dim i As Integer
 
-        Dim distanceToValue As Long
+        Dim valueX As Long
 
         For i = 0 To SLIDERMAXVALUE
 
-            distanceToValue = SLIDERSTARTX + i * SLIDERSTEPSIZE
-            If abs(CInt(distanceToValue - newX)) < closestDistance Then
-                closestDistance = abs(CInt(distanceToValue - newX))
+            valueX = SLIDERSTARTX + i * SLIDERSTEPSIZE
+            If abs(CInt(valueX - newX)) < closestDistance Then
+                closestDistance = abs(CInt(valueX - newX))
                 closestValue = i
             End If
 
