@@ -37,28 +37,28 @@ Public Class clsParseB2B
 
 
     Private Function parseHeaderLine(ByVal nline As String) As Boolean
-        Dim f_seatName As String
+        Dim seatName As String
         Dim seatMoney As Long
         Dim nSeat As Integer
 
         sp.line = nline
 
         '***************************************************************
-        Dim ns As String = sp.readWord
+        Dim word As String = sp.readWord
         ' An empty line counts as handled, so the other parsers never see it.
-        If ns = "" Then Return True
+        If word = "" Then Return True
 
-        If ns = "game" Then
+        If word = "game" Then
             Dim s As String = sp.readWord
             If s = "#" Then
                 ' game header separator symbol # just for compatibility
                 sp.optionalCharacters("#")
                 s = sp.readWord ' game id
                 If sp.readWord <> "-" Then Return False
-                ns = sp.readWord 'game type
-                If (ns = "texas") Then
+                word = sp.readWord 'game type
+                If (word = "texas") Then
                     f_gameType = gameTypes.TexasHoldem
-                ElseIf (ns = "omaha") Then
+                ElseIf (word = "omaha") Then
                     ' Any word after "omaha" other than "high" is taken as Hi/Lo.
                     If (sp.readWord = "high") Then
                         f_gameType = gameTypes.Omaha
@@ -83,14 +83,14 @@ Public Class clsParseB2B
 
                 ' Table type
                 If sp.jumpToAfterString(" eur ") Then
-                    f_tableType = 1
+                    f_tableType = tableTypes.cashGame
                 Else
-                    f_tableType = 2
+                    f_tableType = tableTypes.Tournament
                 End If
                 ' tablename
                 If sp.jumpToAfterString("table") = False Then Return True ' tablename not found
-                ns = sp.readWord()
-                If ns = """" Then
+                word = sp.readWord()
+                If word = """" Then
                     f_tableName = sp.readUntilChar("""")
                 End If
                 Return True
@@ -115,11 +115,11 @@ Public Class clsParseB2B
             End If
         End If
 
-        If ns = "dealer" Then
+        If word = "dealer" Then
             sp.optionalCharacters(":")
-            f_seatName = sp.readUntilChar(" ")
-            If f_seatName <> "" Then
-                nSeat = playerSeat(f_seatName)
+            seatName = sp.readUntilChar(" ")
+            If seatName <> "" Then
+                nSeat = playerSeat(seatName)
                 ' The name is looked up among seats already stored, so the dealer is set only if
                 ' that player's seat line came earlier. If the lookup gives 0, the line is parsed
                 ' again as a seat line.
@@ -133,22 +133,21 @@ Public Class clsParseB2B
         '*************************************************************************
         ' Line is a player seat information, example "Seat 1: Player1 () ( $100 USD in seat ) "
         sp.back()
-        f_seatName = sp.readUntilChar(" (")
-        ' Return Nothing in a Boolean function gives False, so a line that is not a seat line goes
-        ' on to parseBodyLine and then parsePlayerActions.
-        If f_seatName = "" Then Return Nothing
-        If sp.readNextChar <> "(" Then Return Nothing
+        seatName = sp.readUntilChar(" (")
+        ' A line that is not a seat line goes on to parseBodyLine and then parsePlayerActions.
+        If seatName = "" Then Return False
+        If sp.readNextChar <> "(" Then Return False
         ' The currency is set to euro only when "EUR" is found. Nothing here sets it back.
         If sp.findString("EUR") Then f_currency = "€"
         seatMoney = sp.readMoneyB2B()
-        If sp.readWord <> "in" Then Return Nothing
-        If sp.readWord <> "seat" Then Return Nothing
+        If sp.readWord <> "in" Then Return False
+        If sp.readWord <> "seat" Then Return False
         nSeat = Val(sp.readWord)
         ' Val gives 0 for a non-numeric seat, so this also rejects a missing number. It keeps the
         ' seat index inside 1 to 10 before the seat arrays are written.
-        If (nSeat < 1 Or 10 < nSeat) Then Return Nothing
-        If f_seatName = "" Then Return Nothing
-        f_seatNames(nSeat) = f_seatName
+        If (nSeat < 1 Or 10 < nSeat) Then Return False
+        If seatName = "" Then Return False
+        f_seatNames(nSeat) = seatName
         f_seatMoney(nSeat) = seatMoney
         Return True
     End Function
@@ -164,17 +163,16 @@ Public Class clsParseB2B
 
         sp.line = nline
 
-        Dim ns As String = sp.readWord
+        Dim word As String = sp.readWord
 
-        If ns = "" Then Return True
-        If ns = "rake" Then
+        If word = "" Then Return True
+        If word = "rake" Then
             ' rake none
-            Dim r As Long = Val(sp.readMoneyB2B)
-            f_rake = r
+            f_rake = sp.readMoneyB2B
 
         End If
 
-        If ns = "flop" Then
+        If word = "flop" Then
             c1 = sp.readNextCard()
             c2 = sp.readNextCard()
             c3 = sp.readNextCard()
@@ -187,7 +185,7 @@ Public Class clsParseB2B
             addToActions(gameActions.dealing, "", 0, 0, "")
             Return True
         End If
-        If ns = "turn" Then
+        If word = "turn" Then
             c1 = sp.readNextCard()
             ' The turn line repeats the three flop cards, so the first three reads are thrown away
             ' and only the fourth card read is kept.
@@ -199,7 +197,7 @@ Public Class clsParseB2B
             addToActions(gameActions.dealing, "", 0, 0, "")
             Return True
         End If
-        If ns = "river" Then
+        If word = "river" Then
             ' The river line repeats the four earlier board cards, so only the fifth card read is
             ' kept. Only that card is checked for a negative no-card result.
             c1 = sp.readNextCard()
@@ -212,7 +210,7 @@ Public Class clsParseB2B
             addToActions(gameActions.dealing, "", 0, 0, "")
             Return True
         End If
-        If ns = "small" Then
+        If word = "small" Then
             If sp.jumpToAfterString("blind:") = False Then Return False
             newBlindPlayer = sp.readUntilChar("( ")
             If playerSeat(newBlindPlayer) = 0 Then Return False
@@ -224,7 +222,7 @@ Public Class clsParseB2B
                 Return True
             End If
         End If
-        If ns = "big" Then
+        If word = "big" Then
             If sp.jumpToAfterString("blind:") = False Then Return False
             newBlindPlayer = sp.readUntilChar("( ")
             If playerSeat(newBlindPlayer) = 0 Then Return False
@@ -235,7 +233,7 @@ Public Class clsParseB2B
             End If
         End If
         ' A blind posted out of turn is recorded as a big blind.
-        If ns = "blind" Then
+        If word = "blind" Then
             If sp.jumpToAfterString("out") = False Then Return False
             If sp.jumpToAfterString("turn:") = False Then Return False
             newBlindPlayer = sp.readUntilChar("( ")

@@ -29,9 +29,9 @@ Public Class clsParseInterPoker
         ' The currency is only set when a seat line shows a $, £ or € sign. A hand with no such
         ' sign is taken as play money.
         If f_currency = "" Then
-            f_tableType = 2 'play
+            f_tableType = tableTypes.Tournament 'play
         Else
-            f_tableType = 1 'real-money
+            f_tableType = tableTypes.cashGame 'real-money
         End If
     End Sub
 
@@ -42,7 +42,7 @@ Public Class clsParseInterPoker
     ''' </summary>
     Private Function parseHeaderLine(ByVal nline As String) As Boolean
         Dim n1, n2 As Long
-        Dim s1, s2 As String
+        Dim word, month As String
         Dim seat As Integer
         Dim numOFSeats As Integer
 
@@ -55,15 +55,15 @@ Public Class clsParseInterPoker
 
         sp.line = nline
 
-        s1 = sp.readWord
+        word = sp.readWord
 
-        If s1 = "" Then
+        If word = "" Then
             Return True
         End If
 
-        If s1 = "game" Then
+        If word = "game" Then
             sp.optionalCharacters("#")
-            s1 = sp.readWord
+            word = sp.readWord
 
             ' Only hold'em and Omaha are recognised here. Any other game returns False, so the
             ' line falls through to the other parsers.
@@ -78,7 +78,7 @@ Public Class clsParseInterPoker
             Else
                 Return False
             End If
-            f_gameID = s1
+            f_gameID = word
 
             ' The generic "limit" test must stay last so the explicit NL, PL and FL abbreviations,
             ' and "no limit" and "pot limit" written out, win. If nothing matches, f_limit keeps
@@ -120,16 +120,16 @@ Public Class clsParseInterPoker
         ' TABLE
         ' TABLE: "Altamont I" Seat #3 is the button
         ' TABLE ‘Reporters’ 4-max Seat #2 is the button        
-        If s1 = "table" Then
+        If word = "table" Then
             sp.optionalCharacters(":=,;")
-            s1 = sp.readWord()
+            word = sp.readWord()
             ' A table-closed line is accepted, but nothing is recorded.
-            If s1 = "closed" Then
+            If word = "closed" Then
                 Return True
             End If
-            If s1 = """" Then
+            If word = """" Then
                 f_tableName = sp.readUntilChar("""")
-            ElseIf s1 = ChrW(&H2018) Then
+            ElseIf word = ChrW(&H2018) Then
                 ' A name in single curly quotes, as in the second example.
                 f_tableName = sp.readUntilChar(ChrW(&H2019))
             Else
@@ -142,21 +142,21 @@ Public Class clsParseInterPoker
             If Not sp.jumpToAfterString("seat") Then Return True
             ' Falls through to the seat handling below, so "Seat #3 is the button" on the same
             ' line still sets the button.
-            s1 = "seat"
+            word = "seat"
         End If
 
-        If s1 = "seat" Then
+        If word = "seat" Then
             sp.optionalCharacters(":=,;#")
             seat = CInt(Val(sp.readWord))
             ' Seats are limited to 1..10 because the f_seat arrays are indexed by seat number.
             If seat < 1 Or seat > 10 Then Return False
-            s1 = sp.readWord
+            word = sp.readWord
 
-            If s1 = "is" Then
-                s1 = sp.readWord
-                If s1 <> "the" Then Return False
-                s1 = sp.readWord
-                If s1 <> "button" Then Return False
+            If word = "is" Then
+                word = sp.readWord
+                If word <> "the" Then Return False
+                word = sp.readWord
+                If word <> "button" Then Return False
                 f_buttonPos = seat
                 Return True
             End If
@@ -165,7 +165,7 @@ Public Class clsParseInterPoker
 
             sp.optionalCharacters(":=,;")
             ' A name ends at the first space or punctuation mark.
-            s1 = sp.readUntilChar(" (.,;:<[{")
+            word = sp.readUntilChar(" (.,;:<[{")
 
             If sp.findString("$") Then
                 f_currency = "$"
@@ -175,8 +175,8 @@ Public Class clsParseInterPoker
                 f_currency = "€"
             End If
             n1 = sp.readMoney()
-            If s1 = "" Then Return False
-            f_seatNames(seat) = s1
+            If word = "" Then Return False
+            f_seatNames(seat) = word
             ' Only the first nonzero stack for a seat is kept. A later seat line still replaces
             ' the name but not the money.
             If f_seatMoney(seat) = 0 Then
@@ -188,7 +188,7 @@ Public Class clsParseInterPoker
 
         ' NL
 
-        If s1 = "nl" Or s1 = "fl" Or s1 = "pl" Then
+        If word = "nl" Or word = "fl" Or word = "pl" Then
             If sp.findString("hold'em") Then
                 f_gameType = gameTypes.TexasHoldem
             ElseIf sp.findString("omahahilo") Then
@@ -200,7 +200,7 @@ Public Class clsParseInterPoker
             Else
                 Return False
             End If
-            f_limit = UCase(s1)
+            f_limit = UCase(word)
             If Not sp.jumpToAfterString("blinds") Then Return True
             n1 = sp.readMoney
             n2 = sp.readMoney
@@ -215,7 +215,7 @@ Public Class clsParseInterPoker
         ' 6 Card Omaha Hi/Low Limit 
         ' 10/20 Hold'em No Limit (9 max)
 
-        If InStr("0123456789$", Left(s1, 1)) > 0 Then
+        If InStr("0123456789$", Left(word, 1)) > 0 Then
             If sp.findString("hold'em") Then
                 f_gameType = gameTypes.TexasHoldem
             ElseIf sp.findString("omahahilo") Then
@@ -242,13 +242,13 @@ Public Class clsParseInterPoker
 
             If Not sp.jumpToAfterString("-") Then Return True
 
-            s1 = sp.readWord
+            word = sp.readWord
             sp.optionalCharacters(",")
             ' Padding keeps a short word three characters long, so the month match compares like
-            ' lengths. The weekday in s1 is skipped. An unknown month leaves the date fields
+            ' lengths. The weekday in word is skipped. An unknown month leaves the date fields
             ' unset.
-            s2 = Left(sp.readWord & "+++", 3)
-            Select Case s2
+            month = Left(sp.readWord & "+++", 3)
+            Select Case month
                 Case "jan" : f_timeMonth = 1
                 Case "feb" : f_timeMonth = 2
                 Case "mar" : f_timeMonth = 3
@@ -283,7 +283,7 @@ Public Class clsParseInterPoker
         'Total number of players : 5
         ' Total number of players : 2/6
 
-        If s1 = "total" Then
+        If word = "total" Then
             If Not sp.jumpToAfterString("number") Then Return False
             If Not sp.jumpToAfterString("players") Then Return False
             sp.readUntilChar("0123456789")
@@ -295,7 +295,7 @@ Public Class clsParseInterPoker
         End If
         '*** SUMMARY ***
         '*** POKER HAND #106276540: ***
-        If Left(s1, 3) = "---" Then
+        If Left(word, 3) = "---" Then
             If sp.readWord = "summary" Then
                 ' Everything after the summary header is ignored until initParse.
                 done = True
@@ -312,21 +312,21 @@ Public Class clsParseInterPoker
     ''' </summary>
     Private Function parseBodyLine(ByVal nline As String) As Boolean
         Dim seat As Integer
-        Dim c1, c2, c3, c4, c5, c6, c7 As Integer
+        Dim c1, c2, c3, c4 As Integer
         Dim n As Long
-        Dim s1, s2 As String
+        Dim word, playerName As String
 
         c1 = 0 : c2 = 0 : c3 = 0 : c4 = 0
 
         sp.line = nline
-        s1 = sp.readWord
+        word = sp.readWord
 
 
         'blank line
-        If s1 = "" Then Return True
+        If word = "" Then Return True
 
         '==========Card actions=============
-        If Left(s1 & " ", 2) = "--" Then
+        If Left(word & " ", 2) = "--" Then
             If sp.jumpToAfterString("hole") Then
                 addToActions(gameActions.dealing, "", 0, 0, "")
                 Return True
@@ -364,10 +364,10 @@ Public Class clsParseInterPoker
             End If
         End If
 
-        If s1 = "dealt" Then
+        If word = "dealt" Then
             sp.jumpToAfterString("to")
-            s2 = sp.readUntilChar(" :;=[({")
-            seat = playerSeat(s2)
+            playerName = sp.readUntilChar(" :;=[({")
+            seat = playerSeat(playerName)
             If seat = 0 Then Return False
             ' The number of hole cards depends on f_gameType, so the game line must be parsed
             ' before the deal lines.
@@ -409,19 +409,19 @@ Public Class clsParseInterPoker
                 End If
             End If
             ' The hero is the last player dealt to.
-            f_heroName = s2
+            f_heroName = playerName
             Return True
         End If
 
-        If s1 = "returned" Then
+        If word = "returned" Then
             If Not sp.jumpToAfterString("uncalled") Then Return False
             sp.jumpToAfterString("bets")
             n = sp.readMoney
             sp.jumpToAfterString("to")
-            s2 = sp.readUntilChar(" ")
-            seat = playerSeat(s2)
+            playerName = sp.readUntilChar(" ")
+            seat = playerSeat(playerName)
             If seat = 0 Then Return False
-            addToActions(gameActions.uncalledBetsReturned, s2, n, 0, "")
+            addToActions(gameActions.uncalledBetsReturned, playerName, n, 0, "")
             Return True
         End If
 
@@ -437,112 +437,110 @@ Public Class clsParseInterPoker
         Dim seat As Integer
         Dim c1, c2, c3, c4, c5, c6, c7 As Integer
         Dim n As Long
-        Dim s1, s2 As String
-        Dim isSide As Integer = 0
-        Dim de As Integer = 0
+        Dim action, playerName As String
+        Dim pot As Integer = 0
+        Dim blindAction As gameActions
 
-        c1 = 0 : c2 = 0 : c3 = 0 : c4 = 0 : c4 = 0
+        c1 = 0 : c2 = 0 : c3 = 0 : c4 = 0
 
         sp.line = nline
 
         '==========Player actions=============
-        s2 = sp.readUntilChar(" :;=")
-        seat = playerSeat(s2)
+        playerName = sp.readUntilChar(" :;=")
+        seat = playerSeat(playerName)
         If seat = 0 Then Return False
 
         sp.optionalCharacters(":,;")
-        s1 = sp.readWord
+        action = sp.readWord
 
-        If s1 = "folds" Then
-            addToActions(gameActions.folds, s2, 0, 0, "")
+        If action = "folds" Then
+            addToActions(gameActions.folds, playerName, 0, 0, "")
             Return True
-        ElseIf s1 = "checks" Then
-            addToActions(gameActions.checks, s2, 0, 0, "")
+        ElseIf action = "checks" Then
+            addToActions(gameActions.checks, playerName, 0, 0, "")
             Return True
 
-        ElseIf s1 = "bets" Then
+        ElseIf action = "bets" Then
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.bets, s2, n, 0, "")
+            addToActions(gameActions.bets, playerName, n, 0, "")
             Return True
 
-        ElseIf s1 = "raises" Then
+        ElseIf action = "raises" Then
             n = sp.readMoney
             If n = 0 Then Return False
             If sp.jumpToAfterString("all-in") Then
                 ' A raise records the total amount, while a call or all-in without a raise records
                 ' the amount added.
-                addToActions(gameActions.allin_totalAmountOwnStack, s2, n, 0, "")
+                addToActions(gameActions.allin_totalAmountOwnStack, playerName, n, 0, "")
             Else
-                addToActions(gameActions.raises_totalAmountOwnStack, s2, n, 0, "")
+                addToActions(gameActions.raises_totalAmountOwnStack, playerName, n, 0, "")
             End If
             Return True
 
-        ElseIf s1 = "calls" Then
+        ElseIf action = "calls" Then
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.calls_amountAddedToOWnStack, s2, n, 0, "")
+            addToActions(gameActions.calls_amountAddedToOWnStack, playerName, n, 0, "")
             Return True
 
         ElseIf sp.jumpToAfterString("all-in") Then
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.allin_amountAddedToOWnStack, s2, n, 0, "")
+            addToActions(gameActions.allin_amountAddedToOWnStack, playerName, n, 0, "")
             Return True
 
         ElseIf sp.jumpToAfterString("small") Then
             If Not sp.jumpToAfterString("blind") Then Return False
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.smallBlind, s2, n, 0, "")
+            addToActions(gameActions.smallBlind, playerName, n, 0, "")
             Return True
 
         ElseIf sp.jumpToAfterString("ante") Then
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.postsAnte, s2, n, 0, "")
+            addToActions(gameActions.postsAnte, playerName, n, 0, "")
             Return True
 
-        ElseIf s1 = "bring" Then
+        ElseIf action = "bring" Then
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.bringsIn, s2, n, 0, "")
+            addToActions(gameActions.bringsIn, playerName, n, 0, "")
             Return True
 
-        ElseIf s1 = "completes" Then
+        ElseIf action = "completes" Then
             n = sp.readMoney
             If n = 0 Then Return False
-            addToActions(gameActions.Completes, s2, n, 0, "")
+            addToActions(gameActions.Completes, playerName, n, 0, "")
             Return True
 
         ElseIf sp.jumpToAfterString("big") Then
             If Not sp.jumpToAfterString("blind") Then Return False
             If sp.jumpToAfterString("dead") Then
-                de = 2 'dead
+                blindAction = gameActions.bigBlindPlusDead
             Else
-                de = 1 'big
+                blindAction = gameActions.bigBlind
             End If
             n = sp.readMoney
             If n = 0 Then Return False
-            ' This cast relies on gameActions having the numeric values 1 for big blind and 2 for
-            ' dead blind.
-            addToActions(CType(de, gameActions), s2, n, 0, "")
+            addToActions(blindAction, playerName, n, 0, "")
             Return True
 
         ElseIf sp.jumpToAfterString("left") Then
-            addToActions(gameActions.leftTable, s2, 0, 0, "")
+            addToActions(gameActions.leftTable, playerName, 0, 0, "")
             Return True
         ElseIf sp.jumpToAfterString("disconnected") Then
-            addToActions(gameActions.disconnected, s2, 0, 0, "")
+            addToActions(gameActions.disconnected, playerName, 0, 0, "")
             Return True
         ElseIf sp.jumpToAfterString("respond") Then
-            addToActions(gameActions.noRespond, s2, 0, 0, "")
+            addToActions(gameActions.noRespond, playerName, 0, 0, "")
             Return True
         ElseIf sp.jumpToAfterString("reconnected") Then
-            addToActions(gameActions.reconnected, s2, 0, 0, "")
+            addToActions(gameActions.reconnected, playerName, 0, 0, "")
             Return True
 
-        ElseIf s1 = "shows" Then
+        ElseIf action = "shows" Then
             c1 = sp.readNextCard
             c2 = sp.readNextCard
             c3 = sp.readNextCard
@@ -560,12 +558,12 @@ Public Class clsParseInterPoker
             f_seatCard5(seat) = c5
             f_seatCard6(seat) = c6
             f_seatCard7(seat) = c7
-            addToActions(gameActions.shows, s2, 0, 0, "")
+            addToActions(gameActions.shows, playerName, 0, 0, "")
             Return True
-        ElseIf s1 = "doesn" Or s1 = "mucks" Or s1 = "does" Then
-            If s1 = "doesn" Then
+        ElseIf action = "doesn" Or action = "mucks" Or action = "does" Then
+            If action = "doesn" Then
                 If Not sp.jumpToAfterString("show") Then Return False
-            ElseIf s1 = "does" Then
+            ElseIf action = "does" Then
                 If Not sp.jumpToAfterString("not") Then Return False
                 If Not sp.jumpToAfterString("show") Then Return False
             Else ' mucks
@@ -589,27 +587,27 @@ Public Class clsParseInterPoker
                 f_seatCard6(seat) = c6
                 f_seatCard7(seat) = c7
             End If
-            addToActions(gameActions.mucks, s2, 0, 0, "")
+            addToActions(gameActions.mucks, playerName, 0, 0, "")
             Return True
-        ElseIf s1 = "wins" Or s1 = "collects" Then
+        ElseIf action = "wins" Or action = "collects" Then
             n = sp.readMoney
             If n = 0 Then Return False
 
             ' Zero means the main pot. Otherwise this is the number after "side pot #".
-            isSide = 0
+            pot = 0
             If sp.jumpToAfterString("side") Then
                 If sp.jumpToAfterString("pot") Then
                     sp.optionalCharacters("#")
-                    isSide = CInt(Val(sp.readWord))
+                    pot = CInt(Val(sp.readWord))
                 End If
             End If
-            addToActions(gameActions.wins, s2, n, isSide, "")
+            addToActions(gameActions.wins, playerName, n, pot, "")
             Return True
 
-        ElseIf s1 = "balance" Then
+        ElseIf action = "balance" Then
             If sp.jumpToAfterString("collected") Then
                 n = sp.readMoney
-                addToActions(gameActions.wins, s2, n, 0, "")
+                addToActions(gameActions.wins, playerName, n, 0, "")
             End If
             If sp.jumpToAfterString("[") Then
                 c1 = sp.readNextCard

@@ -20,7 +20,7 @@ Public Class clsParsePartyPoker
     Public Sub initParse()
         ' Only the table type is reset here. Names, stacks, cards, limits and blinds keep their
         ' values from the previous hand until they are overwritten.
-        f_tableType = 1
+        f_tableType = tableTypes.cashGame
 
     End Sub
     '//////////////////////////////////////////////////////////////////////////////////////////////////
@@ -50,18 +50,18 @@ Public Class clsParsePartyPoker
     'Table Madison - $1/$2 No Limit Hold'em - 6 - 4/4/2003 7:27:20 PM () - Menu
     Private Function parseHeaderLine(ByVal nline As String) As Boolean
 
-        Dim n1 As String 'first word in header line
+        Dim word As String 'first word in header line
 
         sp.line = nline
 
-        n1 = sp.readWord 'first word tells if this is a header line
+        word = sp.readWord 'first word tells if this is a header line
 
-        If n1 = "" Then
+        If word = "" Then
             ' An empty line counts as handled, so it never reaches the body or action parsers.
             Return True
         End If
 
-        If Left(n1, 1) = "*" Then
+        If Left(word, 1) = "*" Then
             'parse for hand history
             '"*** Hand History For Game 14580434-31 ***"
 
@@ -79,7 +79,7 @@ Public Class clsParsePartyPoker
         End If
 
         '///  start parsing line ///
-        If n1 = "game" Then
+        If word = "game" Then
             'get game ID etc
 
             Dim pid As String
@@ -95,7 +95,7 @@ Public Class clsParsePartyPoker
                     f_gameType = gameTypes.Omaha
                 End If
             Else
-                ' Jumps past the rest of this branch with n1 still "game", so no later branch
+                ' Jumps past the rest of this branch with word still "game", so no later branch
                 ' matches and the function returns False. The line then goes on to body and action
                 ' parsing, and the game ID is left unchanged.
                 GoTo skipthisline
@@ -139,14 +139,14 @@ Public Class clsParsePartyPoker
             Return True
         End If
 skipthisline:
-        If n1 = "table" Then
+        If word = "table" Then
             'table name line
             sp.optionalCharacters(":=,;")
-            n1 = sp.readWord
-            If n1 = "closed" Then
+            word = sp.readWord
+            If word = "closed" Then
                 Return True
             End If
-            If n1 = """" Then
+            If word = """" Then
                 f_tableName = sp.readUntilChar("""")
             Else
                 ' The word just read was not a quote, so it is un-read and becomes part of the
@@ -156,15 +156,15 @@ skipthisline:
             End If
             f_tableName = Trim(f_tableName)
             If sp.jumpToAfterString("seat") = True Then
-                ' Sets n1 to "seat" so the same line falls through into the seat branch below. The
+                ' Sets word to "seat" so the same line falls through into the seat branch below. The
                 ' seat branch must therefore stay after this one.
-                n1 = "seat"
+                word = "seat"
             Else
                 Return True
             End If
         End If
 
-        If n1 = "seat" Then
+        If word = "seat" Then
             'seat startup lines
             Dim nPosition As Integer
             sp.optionalCharacters(":=,;")
@@ -175,14 +175,14 @@ skipthisline:
                 Return False
             End If
 
-            n1 = sp.readWord
-            If n1 = "is" Then
-                n1 = sp.readWord
-                If n1 <> "the" Then
+            word = sp.readWord
+            If word = "is" Then
+                word = sp.readWord
+                If word <> "the" Then
                     Return False
                 End If
-                n1 = sp.readWord
-                If n1 <> "button" Then
+                word = sp.readWord
+                If word <> "button" Then
                     Return False
                 End If
                 'seat X is the button
@@ -210,7 +210,7 @@ skipthisline:
             End If
 
         End If
-        If n1 = "nl" Or n1 = "fl" Or n1 = "pl" Then
+        If word = "nl" Or word = "fl" Or word = "pl" Then
             'game header line, contains betting limit and betting money
 
             If sp.findString("hold'em") = True Then
@@ -226,16 +226,16 @@ skipthisline:
             End If
 
             If sp.jumpToAfterString("trny:") = True Then
-                ' f_tableType becomes 2 only when tournament text is found. Otherwise it keeps the
-                ' 1 set in initParse.
-                f_tableType = 2
+                ' f_tableType becomes Tournament only when tournament text is found. Otherwise it
+                ' keeps the cashGame set in initParse.
+                f_tableType = tableTypes.Tournament
             Else
                 If sp.jumpToAfterString("tournament") = True Then
-                    f_tableType = 2
+                    f_tableType = tableTypes.Tournament
                 End If
             End If
 
-            f_limit = UCase(n1)
+            f_limit = UCase(word)
 
             'jump to Blinds $X/Y
             If sp.jumpToAfterString("blinds") = False Then
@@ -263,7 +263,7 @@ skipthisline:
         End If
         ' This is the only header branch that recognises stud, and it is reached when the first
         ' word starts with a digit or "$".
-        If InStr("0123456789$", Left(n1, 1)) > 0 Then
+        If InStr("0123456789$", Left(word, 1)) > 0 Then
             'limit amount and money - in other words, this is a game header
             If sp.findString("hold'em") = True Then
                 f_gameType = gameTypes.TexasHoldem
@@ -291,7 +291,7 @@ skipthisline:
             End If
 
             If sp.jumpToAfterString("Tournament") = True Then
-                f_tableType = 2
+                f_tableType = tableTypes.Tournament
             End If
 
             If sp.jumpToAfterString("-") = False Then
@@ -301,7 +301,7 @@ skipthisline:
             decodeDate()
             Return True
         End If
-        If n1 = "total" Then
+        If word = "total" Then
             'Total number of players: 4
             If sp.jumpToAfterString("number") = False Then
                 Return False
@@ -332,7 +332,7 @@ skipthisline:
 
         sp.line = nline
 
-        Dim n1 As String 'First word of the line
+        Dim word As String 'First word of the line
         Dim nSeat As Integer
 
         Dim nCard1 As Integer, nCard2 As Integer, nCard3 As Integer, nCard4 As Integer
@@ -342,14 +342,14 @@ skipthisline:
         nCard3 = 0
         nCard4 = 0
 
-        n1 = sp.readWord
-        If n1 = "" Then
+        word = sp.readWord
+        If word = "" Then
             Return True
         End If
 
         ' Lines starting with "**" or "--" mark a new street. Each recognised marker adds one
         ' dealing action, with no name or amount.
-        If Left(n1 & " ", 2) = "**" Or Left(n1 & " ", 2) = "--" Then
+        If Left(word & " ", 2) = "**" Or Left(word & " ", 2) = "--" Then
             If sp.jumpToAfterString("down") = True Then
                 If sp.jumpToAfterString("cards") = False Then
                     Return False
@@ -417,7 +417,7 @@ skipthisline:
             End If
         End If
 
-        If n1 = "dealt" Then
+        If word = "dealt" Then
             'dealt to player1: [comma separated list of cards]
             sp.jumpToAfterString("to")
             Dim cName As String
@@ -510,7 +510,7 @@ skipthisline:
 
 
         'uncalled bets
-        If n1 = "returned" Then
+        If word = "returned" Then
             If sp.jumpToAfterString("uncalled") = False Then
                 Return False
             End If
@@ -536,26 +536,24 @@ skipthisline:
     Public Function parsePlayerActions(ByVal nline As String) As Boolean
         'player lines start with player name
 
-        Dim n3 As Integer
-        Dim n1 As String 'First word of the line (player name)
+        Dim blindAction As gameActions
+        Dim playerName As String 'First word of the line (player name)
         Dim nSeat As Integer
-        Dim nCard1 As Integer, nCard2 As Integer, nCard3 As Integer, nCard4 As Integer, nCard5 As Integer, nCard6 As Integer, nCard7 As Integer, ns As Integer
+        Dim nCard1 As Integer, nCard2 As Integer, nCard3 As Integer, nCard4 As Integer, nCard5 As Integer, nCard6 As Integer, nCard7 As Integer
 
         Dim nPot As Integer
         Dim nAmount As Long
 
 
-        Dim n2 As String 'Second word
-        n3 = 0
-        ns = 0
+        Dim action As String 'Second word
 
 
         sp.line = nline
         ' The name ends at the first space or separator, so only names without spaces can match a
         ' seat.
-        n1 = sp.readUntilChar(" :;=")
+        playerName = sp.readUntilChar(" :;=")
 
-        nSeat = playerSeat(n1)
+        nSeat = playerSeat(playerName)
         ' Lines that do not start with a seated player's name are left unhandled.
         If nSeat = 0 Then
             Return False
@@ -563,7 +561,7 @@ skipthisline:
         '///////////////////////////////////////////////////////////////////////////////////////////////////////////////////
         'read chat
         If sp.readNextChar = ":" Then
-            addToActions(gameActions.chats, n1, 0, 0, sp.readUntilEndOfLine)
+            addToActions(gameActions.chats, playerName, 0, 0, sp.readUntilEndOfLine)
             Return True
         End If
 
@@ -574,39 +572,39 @@ skipthisline:
         'player actions etc.
         sp.optionalCharacters(":,;")
         'read second word
-        n2 = sp.readWord()
+        action = sp.readWord()
 
-        If n2 = "folds" Then addToActions(gameActions.folds, n1, 0, 0, "") : Return True
-        If n2 = "checks" Then addToActions(gameActions.checks, n1, 0, 0, "") : Return True
+        If action = "folds" Then addToActions(gameActions.folds, playerName, 0, 0, "") : Return True
+        If action = "checks" Then addToActions(gameActions.checks, playerName, 0, 0, "") : Return True
 
         'read money amount 
 
-        If n2 = "bets" Then
+        If action = "bets" Then
             nAmount = sp.readMoney()
             ' A zero amount means no money was found. The line is rejected and no action is added.
             ' The same rule applies to every money action below.
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.bets, n1, nAmount, 0, "")
+            addToActions(gameActions.bets, playerName, nAmount, 0, "")
             Return True
         End If
 
-        If n2 = "raises" Then
+        If action = "raises" Then
             nAmount = sp.readMoney()
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.rasies_amountAddedToOwnStack, n1, nAmount, 0, "")
+            addToActions(gameActions.rasies_amountAddedToOwnStack, playerName, nAmount, 0, "")
             Return True
         End If
 
-        If n2 = "calls" Then
+        If action = "calls" Then
             nAmount = sp.readMoney()
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.calls_amountAddedToOWnStack, n1, nAmount, 0, "")
+            addToActions(gameActions.calls_amountAddedToOWnStack, playerName, nAmount, 0, "")
             Return True
         End If
 
@@ -617,7 +615,7 @@ skipthisline:
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.allin_amountAddedToOWnStack, n1, nAmount, 0, "")
+            addToActions(gameActions.allin_amountAddedToOWnStack, playerName, nAmount, 0, "")
             Return True
         End If
 
@@ -627,7 +625,7 @@ skipthisline:
                 If nAmount = 0 Then
                     Return False
                 End If
-                addToActions(gameActions.smallBlind, n1, nAmount, 0, "")
+                addToActions(gameActions.smallBlind, playerName, nAmount, 0, "")
                 Return True
             End If
             ' Matches "small" without "blind", so the line is rejected before the ante and big
@@ -640,64 +638,62 @@ skipthisline:
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.postsAnte, n1, nAmount, 0, "")
+            addToActions(gameActions.postsAnte, playerName, nAmount, 0, "")
             Return True
         End If
-        If n2 = "bring" Then
+        If action = "bring" Then
             nAmount = sp.readMoney()
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.bringsIn, n1, nAmount, 0, "")
+            addToActions(gameActions.bringsIn, playerName, nAmount, 0, "")
             Return True
         End If
-        If n2 = "completes" Then
+        If action = "completes" Then
             nAmount = sp.readMoney()
             If nAmount = 0 Then
                 Return False
             End If
-            addToActions(gameActions.Completes, n1, nAmount, 0, "")
+            addToActions(gameActions.Completes, playerName, nAmount, 0, "")
             Return True
         End If
         If sp.jumpToAfterString("big") = True Then
             If sp.jumpToAfterString("blind") = True Then
                 If sp.jumpToAfterString("dead") = True Then
-                    n3 = 2
+                    blindAction = gameActions.bigBlindPlusDead
                 Else
-                    n3 = 1
+                    blindAction = gameActions.bigBlind
                 End If
                 nAmount = sp.readMoney()
                 If nAmount = 0 Then
                     Return False
                 End If
-                ' Passes n3 straight through as the action code rather than a gameActions member:
-                ' 2 when "dead" follows "blind", otherwise 1.
-                addToActions(n3, n1, nAmount, 0, "")
+                addToActions(blindAction, playerName, nAmount, 0, "")
                 Return True
             End If
             Return False
         End If
 
         If sp.jumpToAfterString("left") = True Then
-            addToActions(gameActions.leftTable, n1, 0, 0, "")
+            addToActions(gameActions.leftTable, playerName, 0, 0, "")
             Return True
         End If
         If sp.jumpToAfterString("disconnected") = True Then
-            addToActions(gameActions.disconnected, n1, 0, 0, "")
+            addToActions(gameActions.disconnected, playerName, 0, 0, "")
             Return True
         End If
 
         If sp.jumpToAfterString("respond") = True Then
             'player not responding
-            addToActions(gameActions.noRespond, n1, 0, 0, "")
+            addToActions(gameActions.noRespond, playerName, 0, 0, "")
             Return True
         End If
         If sp.jumpToAfterString("reconnected") = True Then
-            addToActions(gameActions.reconnected, n1, 0, 0, "")
+            addToActions(gameActions.reconnected, playerName, 0, 0, "")
             Return True
         End If
         'shows cards
-        If n2 = "shows" Then
+        If action = "shows" Then
             nCard1 = sp.readNextCard
             nCard2 = sp.readNextCard
             nCard3 = sp.readNextCard
@@ -719,20 +715,20 @@ skipthisline:
             f_seatCard6(nSeat) = nCard6
             f_seatCard7(nSeat) = nCard7
 
-            addToActions(gameActions.shows, n1, 0, 0, "")
+            addToActions(gameActions.shows, playerName, 0, 0, "")
             Return True
         End If
 
         'wins or collects money 
 
-        If n2 = "doesn" Or n2 = "mucks" Or n2 = "does" Then
+        If action = "doesn" Or action = "mucks" Or action = "does" Then
             'does not show or bets hand, mucks hand : hide cards
             'Doesn't show cards or bets hand: do nothing
-            If n2 = "doesn" Then
+            If action = "doesn" Then
                 If sp.jumpToAfterString("show") = False Then
                     Return False
                 End If
-            ElseIf n2 = "does" Then
+            ElseIf action = "does" Then
                 If sp.jumpToAfterString("not") = False Then
                     Return False
                 End If
@@ -763,10 +759,10 @@ skipthisline:
                 f_seatCard6(nSeat) = nCard6
                 f_seatCard7(nSeat) = nCard7
             End If
-            addToActions(gameActions.mucks, n1, 0, 0, "")
+            addToActions(gameActions.mucks, playerName, 0, 0, "")
             Return True
         End If
-        If n2 = "wins" Or n2 = "collects" Then
+        If action = "wins" Or action = "collects" Then
             'collects (win) some money
             nAmount = sp.readMoney()
             If nAmount = 0 Then
@@ -780,18 +776,18 @@ skipthisline:
                     nPot = Val(sp.readWord)
                 End If
             End If
-            addToActions(gameActions.wins, n1, nAmount, nPot, "")
+            addToActions(gameActions.wins, playerName, nAmount, nPot, "")
             Return True
         End If
 
         ' A collected amount adds a win even when it is zero. The function returns True only when
         ' at least two cards are read, so a line with only an amount still returns False after
         ' adding the win.
-        If n2 = "balance" Then
+        If action = "balance" Then
             'cards
             If sp.jumpToAfterString("collected") = True Then
                 nAmount = sp.readMoney()
-                addToActions(gameActions.wins, n1, nAmount, 0, "")
+                addToActions(gameActions.wins, playerName, nAmount, 0, "")
             End If
             If sp.jumpToAfterString("[") = True Then
                 nCard1 = sp.readNextCard
@@ -828,18 +824,18 @@ skipthisline:
 
         '//////////////////////////////////////////////////////////////////////////////////////////////////
         'read week day (does not matter)
-        Dim n1 As String
+        Dim word As String
         ' The weekday is read only to move past it.
-        n1 = sp.readWord
+        word = sp.readWord
 
         '//////////////////////////////////////////////////////////////////////////////////////////////////
         'read month
         sp.optionalCharacters(",")
-        n1 = sp.readWord 'month
+        word = sp.readWord 'month
         ' Padding makes sure there are always three characters, so a short word such as "ma"
         ' becomes "ma+" and falls to Case Else.
-        n1 = Left(n1 & "+++", 3) ' first three letters
-        Select Case n1
+        word = Left(word & "+++", 3) ' first three letters
+        Select Case word
             Case "jan" : f_timeMonth = 1
             Case "feb" : f_timeMonth = 2
             Case "mar" : f_timeMonth = 3
