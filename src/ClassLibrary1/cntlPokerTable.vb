@@ -2267,56 +2267,56 @@ Public Class cntlPokerTable
         ' card_handles arrays, so later changes to cg would alter the snapshot. Returns the new
         ' count, which is the number gotoSavedScreen takes for this snapshot.
         Dim cgNew As New clsChangingData                                    'New data is gathered in this variable
-        Dim b As clsChangingData = cg                                       'b = current data that should be saved
+        Dim current As clsChangingData = cg                                 'the data that should be saved
         Dim iIdx As Integer
         Dim playerIdx As Integer
 
         For playerIdx = 0 To UBound(cg.players)
-            cgNew.players(playerIdx).isPlaying = b.players(playerIdx).isPlaying
-            cgNew.players(playerIdx).isStillPlaying = b.players(playerIdx).isStillPlaying
-            cgNew.players(playerIdx).name = b.players(playerIdx).name
-            cgNew.players(playerIdx).money = b.players(playerIdx).money
-            cgNew.players(playerIdx).isAllIn = b.players(playerIdx).isAllIn
-            cgNew.players(playerIdx).wonMoney = b.players(playerIdx).wonMoney
-            cgNew.players(playerIdx).isDisconnected = b.players(playerIdx).isDisconnected
-            cgNew.players(playerIdx).nameBox_x = b.players(playerIdx).nameBox_x
-            cgNew.players(playerIdx).nameBox_y = b.players(playerIdx).nameBox_y
-            cgNew.players(playerIdx).button_x = b.players(playerIdx).button_x
-            cgNew.players(playerIdx).button_y = b.players(playerIdx).button_y
-            cgNew.players(playerIdx).smallCard_x = b.players(playerIdx).smallCard_x
-            cgNew.players(playerIdx).smallCard_y = b.players(playerIdx).smallCard_y
-            For iIdx = 0 To UBound(b.players(playerIdx).cards)
-                cgNew.players(playerIdx).cards(iIdx) = b.players(playerIdx).cards(iIdx)
-                cgNew.players(playerIdx).card_handles(iIdx) = b.players(playerIdx).card_handles(iIdx)
+            cgNew.players(playerIdx).isPlaying = current.players(playerIdx).isPlaying
+            cgNew.players(playerIdx).isStillPlaying = current.players(playerIdx).isStillPlaying
+            cgNew.players(playerIdx).name = current.players(playerIdx).name
+            cgNew.players(playerIdx).money = current.players(playerIdx).money
+            cgNew.players(playerIdx).isAllIn = current.players(playerIdx).isAllIn
+            cgNew.players(playerIdx).wonMoney = current.players(playerIdx).wonMoney
+            cgNew.players(playerIdx).isDisconnected = current.players(playerIdx).isDisconnected
+            cgNew.players(playerIdx).nameBox_x = current.players(playerIdx).nameBox_x
+            cgNew.players(playerIdx).nameBox_y = current.players(playerIdx).nameBox_y
+            cgNew.players(playerIdx).button_x = current.players(playerIdx).button_x
+            cgNew.players(playerIdx).button_y = current.players(playerIdx).button_y
+            cgNew.players(playerIdx).smallCard_x = current.players(playerIdx).smallCard_x
+            cgNew.players(playerIdx).smallCard_y = current.players(playerIdx).smallCard_y
+            For iIdx = 0 To UBound(current.players(playerIdx).cards)
+                cgNew.players(playerIdx).cards(iIdx) = current.players(playerIdx).cards(iIdx)
+                cgNew.players(playerIdx).card_handles(iIdx) = current.players(playerIdx).card_handles(iIdx)
             Next
         Next
 
         For iIdx = 0 To UBound(cg.playerStacks)
-            cgNew.playerStacks(iIdx).x = b.playerStacks(iIdx).x
-            cgNew.playerStacks(iIdx).y = b.playerStacks(iIdx).y
-            cgNew.playerStacks(iIdx).amount = b.playerStacks(iIdx).amount
-            cgNew.playerStacks(iIdx).alignment = b.playerStacks(iIdx).alignment
-            cgNew.playerStacks(iIdx).handle = b.playerStacks(iIdx).handle
+            cgNew.playerStacks(iIdx).x = current.playerStacks(iIdx).x
+            cgNew.playerStacks(iIdx).y = current.playerStacks(iIdx).y
+            cgNew.playerStacks(iIdx).amount = current.playerStacks(iIdx).amount
+            cgNew.playerStacks(iIdx).alignment = current.playerStacks(iIdx).alignment
+            cgNew.playerStacks(iIdx).handle = current.playerStacks(iIdx).handle
 
         Next
 
         For iIdx = 0 To UBound(cg.tablepots)
-            cgNew.tablepots(iIdx).amount = b.tablepots(iIdx).amount
-            cgNew.tablepots(iIdx).x = b.tablepots(iIdx).x
-            cgNew.tablepots(iIdx).y = b.tablepots(iIdx).y
-            cgNew.tablepots(iIdx).handle = b.tablepots(iIdx).handle
-            cgNew.tablepots(iIdx).alignment = b.tablepots(iIdx).alignment
+            cgNew.tablepots(iIdx).amount = current.tablepots(iIdx).amount
+            cgNew.tablepots(iIdx).x = current.tablepots(iIdx).x
+            cgNew.tablepots(iIdx).y = current.tablepots(iIdx).y
+            cgNew.tablepots(iIdx).handle = current.tablepots(iIdx).handle
+            cgNew.tablepots(iIdx).alignment = current.tablepots(iIdx).alignment
         Next
 
-        cgNew.numCommonCardsOut = b.numCommonCardsOut
-        cgNew.numHandCardsOut = b.numHandCardsOut
-        cgNew.someoneHasWon = b.someoneHasWon
-        cgNew.currentPotNumber = b.currentPotNumber
+        cgNew.numCommonCardsOut = current.numCommonCardsOut
+        cgNew.numHandCardsOut = current.numHandCardsOut
+        cgNew.someoneHasWon = current.someoneHasWon
+        cgNew.currentPotNumber = current.currentPotNumber
 
         'common cards
         For iIdx = 0 To UBound(cg.commonCards)
-            cgNew.commonCards(iIdx) = b.commonCards(iIdx)
-            cgNew.commonCardsHandles(iIdx) = b.commonCardsHandles(iIdx)
+            cgNew.commonCards(iIdx) = current.commonCards(iIdx)
+            cgNew.commonCardsHandles(iIdx) = current.commonCardsHandles(iIdx)
         Next
 
         'Save the screen in the drawing system
@@ -2347,7 +2347,7 @@ Public Class cntlPokerTable
             undoList.Remove(idx)                                                ' start from the end to remove all items after selected screen
         Next
 
-        Dim a As clsChangingData = CType(undoList.Item(screenNum), clsChangingData)                  'Restoring saved data from the selected screen
+        Dim saved As clsChangingData = CType(undoList.Item(screenNum), clsChangingData)              'Restoring saved data from the selected screen
         ' The snapshot is copied into a new object, so play after the restore does not alter the
         ' saved copy.
         Dim cgNew As New clsChangingData                                    'New data is gathered in this variable
@@ -2355,50 +2355,50 @@ Public Class cntlPokerTable
         Dim playerIdx As Integer
 
         For playerIdx = 0 To UBound(cg.players)
-            cgNew.players(playerIdx).isPlaying = a.players(playerIdx).isPlaying
-            cgNew.players(playerIdx).isStillPlaying = a.players(playerIdx).isStillPlaying
-            cgNew.players(playerIdx).name = a.players(playerIdx).name
-            cgNew.players(playerIdx).money = a.players(playerIdx).money
-            cgNew.players(playerIdx).isAllIn = a.players(playerIdx).isAllIn
-            cgNew.players(playerIdx).wonMoney = a.players(playerIdx).wonMoney
-            cgNew.players(playerIdx).isDisconnected = a.players(playerIdx).isDisconnected
-            cgNew.players(playerIdx).nameBox_x = a.players(playerIdx).nameBox_x
-            cgNew.players(playerIdx).nameBox_y = a.players(playerIdx).nameBox_y
-            cgNew.players(playerIdx).button_x = a.players(playerIdx).button_x
-            cgNew.players(playerIdx).button_y = a.players(playerIdx).button_y
-            cgNew.players(playerIdx).smallCard_x = a.players(playerIdx).smallCard_x
-            cgNew.players(playerIdx).smallCard_y = a.players(playerIdx).smallCard_y
-            For iIdx = 0 To UBound(a.players(playerIdx).cards)
-                cgNew.players(playerIdx).cards(iIdx) = a.players(playerIdx).cards(iIdx)
-                cgNew.players(playerIdx).card_handles(iIdx) = a.players(playerIdx).card_handles(iIdx)
+            cgNew.players(playerIdx).isPlaying = saved.players(playerIdx).isPlaying
+            cgNew.players(playerIdx).isStillPlaying = saved.players(playerIdx).isStillPlaying
+            cgNew.players(playerIdx).name = saved.players(playerIdx).name
+            cgNew.players(playerIdx).money = saved.players(playerIdx).money
+            cgNew.players(playerIdx).isAllIn = saved.players(playerIdx).isAllIn
+            cgNew.players(playerIdx).wonMoney = saved.players(playerIdx).wonMoney
+            cgNew.players(playerIdx).isDisconnected = saved.players(playerIdx).isDisconnected
+            cgNew.players(playerIdx).nameBox_x = saved.players(playerIdx).nameBox_x
+            cgNew.players(playerIdx).nameBox_y = saved.players(playerIdx).nameBox_y
+            cgNew.players(playerIdx).button_x = saved.players(playerIdx).button_x
+            cgNew.players(playerIdx).button_y = saved.players(playerIdx).button_y
+            cgNew.players(playerIdx).smallCard_x = saved.players(playerIdx).smallCard_x
+            cgNew.players(playerIdx).smallCard_y = saved.players(playerIdx).smallCard_y
+            For iIdx = 0 To UBound(saved.players(playerIdx).cards)
+                cgNew.players(playerIdx).cards(iIdx) = saved.players(playerIdx).cards(iIdx)
+                cgNew.players(playerIdx).card_handles(iIdx) = saved.players(playerIdx).card_handles(iIdx)
             Next
         Next
 
         For iIdx = 0 To UBound(cg.playerStacks)
-            cgNew.playerStacks(iIdx).x = a.playerStacks(iIdx).x
-            cgNew.playerStacks(iIdx).y = a.playerStacks(iIdx).y
-            cgNew.playerStacks(iIdx).amount = a.playerStacks(iIdx).amount
-            cgNew.playerStacks(iIdx).alignment = a.playerStacks(iIdx).alignment
-            cgNew.playerStacks(iIdx).handle = a.playerStacks(iIdx).handle
+            cgNew.playerStacks(iIdx).x = saved.playerStacks(iIdx).x
+            cgNew.playerStacks(iIdx).y = saved.playerStacks(iIdx).y
+            cgNew.playerStacks(iIdx).amount = saved.playerStacks(iIdx).amount
+            cgNew.playerStacks(iIdx).alignment = saved.playerStacks(iIdx).alignment
+            cgNew.playerStacks(iIdx).handle = saved.playerStacks(iIdx).handle
         Next
 
         For iIdx = 0 To UBound(cg.tablepots)
-            cgNew.tablepots(iIdx).amount = a.tablepots(iIdx).amount
-            cgNew.tablepots(iIdx).x = a.tablepots(iIdx).x
-            cgNew.tablepots(iIdx).y = a.tablepots(iIdx).y
-            cgNew.tablepots(iIdx).handle = a.tablepots(iIdx).handle
-            cgNew.tablepots(iIdx).alignment = a.tablepots(iIdx).alignment
+            cgNew.tablepots(iIdx).amount = saved.tablepots(iIdx).amount
+            cgNew.tablepots(iIdx).x = saved.tablepots(iIdx).x
+            cgNew.tablepots(iIdx).y = saved.tablepots(iIdx).y
+            cgNew.tablepots(iIdx).handle = saved.tablepots(iIdx).handle
+            cgNew.tablepots(iIdx).alignment = saved.tablepots(iIdx).alignment
         Next
 
-        cgNew.numCommonCardsOut = a.numCommonCardsOut
-        cgNew.numHandCardsOut = a.numHandCardsOut
-        cgNew.someoneHasWon = a.someoneHasWon
-        cgNew.currentPotNumber = a.currentPotNumber
+        cgNew.numCommonCardsOut = saved.numCommonCardsOut
+        cgNew.numHandCardsOut = saved.numHandCardsOut
+        cgNew.someoneHasWon = saved.someoneHasWon
+        cgNew.currentPotNumber = saved.currentPotNumber
 
         'common cards
         For iIdx = 0 To UBound(cg.commonCards)
-            cgNew.commonCards(iIdx) = a.commonCards(iIdx)
-            cgNew.commonCardsHandles(iIdx) = a.commonCardsHandles(iIdx)
+            cgNew.commonCards(iIdx) = saved.commonCards(iIdx)
+            cgNew.commonCardsHandles(iIdx) = saved.commonCardsHandles(iIdx)
         Next
 
         'Save the screen in the drawing system
